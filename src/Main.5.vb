@@ -42,9 +42,10 @@ Partial Module Main
                         StrProcName = myAccessApp.Forms(frmName).Module.ProcOfLine(myproc, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc)
                         If InStr(TableList, StrProcName) = 0 Then
                             TableList = TableList & StrProcName & ","
-                            ' Skipping over the procedure's lines means each procedure is found
-                            ' once. The InStr check also stops a name from being listed twice.
-                            myproc = myproc + myAccessApp.Forms(frmName).Module.ProcCountLines(StrProcName, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc)
+                            ' Skipping to the procedure's last line means each procedure is found
+                            ' once, and Next lands on the first line of the next one. The InStr
+                            ' check also stops a name from being listed twice.
+                            myproc = myproc + myAccessApp.Forms(frmName).Module.ProcCountLines(StrProcName, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc) - 1
                         End If
                     End If
                 Next myproc
@@ -141,7 +142,7 @@ Partial Module Main
                                     ' so the generator writes them out as given. Access Open
                                     ' becomes Load, Access Load becomes Activated and Close
                                     ' becomes Closing; any other event keeps its Access name.
-                                    M_Method.Name = frmName & "_" & MyLine & "(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase." & MyLine
+                                    M_Method.Name = frmName.Replace(" ", "_") & "_" & MyLine & "(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase." & MyLine
                                 Catch ex As Exception
                                     MsgBox("Error setting Form Event in CodeFormProcParser " & ex.Message)
 
@@ -175,18 +176,18 @@ BypassReturnTypes:
 
                                 Dim CombinedLine As String = String.Empty
                                 Try
-                                    ' An underscore in the declaration is taken as a line
-                                    ' continuation, and following lines are appended until one has
-                                    ' no underscore. This also moves procbodystartline, so the
-                                    ' body copied later starts after the last continuation line.
-                                    If InStr(StrProName, "_") > 0 Then
+                                    ' An underscore ending the declaration is a line continuation,
+                                    ' and following lines are appended until one does not end in
+                                    ' one. This also moves procbodystartline, so the body copied
+                                    ' later starts after the last continuation line.
+                                    If StrProName.TrimEnd.EndsWith("_") Then
                                         CombinedLine = CombinedLine & StrProName.TrimEnd("_"c, Chr(0))
                                         CombinedLine = CombinedLine.Trim
                                         Do
                                             procbodystartline = procbodystartline + 1
                                             StrProName = myAccessApp.Forms(frmName).Module.Lines(procbodystartline, 1)
                                             CombinedLine = CombinedLine + StrProName.Replace("_", "").Trim
-                                        Loop Until InStr(myAccessApp.Forms(frmName).Module.Lines(procbodystartline, 1), "_") = 0
+                                        Loop Until Not myAccessApp.Forms(frmName).Module.Lines(procbodystartline, 1).TrimEnd.EndsWith("_")
                                         StrProName = CombinedLine
                                     End If
                                 Catch ex As Exception
@@ -439,7 +440,7 @@ BypassReturnTypes:
                 Dim LoadTmod, LoadOPTparam As Array
                 Dim M_LoadEvent As New CodeDom.CodeMemberMethod
 
-                M_LoadEvent.Name = frmName & "_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load"
+                M_LoadEvent.Name = frmName.Replace(" ", "_") & "_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load"
                 M_LoadEvent.Attributes = CodeDom.MemberAttributes.Private
 
                 AddColorModifiers(StrProName, MyLine, NumberofRows, M_LoadEvent, LoadTmod, LoadOPTparam)

@@ -77,15 +77,15 @@ Partial Friend Module Main
                 .Add(New CodeSnippetExpression("Dim MyDGDS as New DataSet"))
                 .Add(New CodeSnippetExpression("Dim MyDGV as New DataView"))
 
-                .Add(New CodeSnippetExpression("DGTablStyle = New DataGridTableStyle"))
+                .Add(New CodeSnippetExpression("DGtableStyle = New DataGridTableStyle"))
                 ' "UserTable" must match the table name passed to GetDataSet and the mapping name
                 ' in FormatGrid. Otherwise the style does not apply to the grid.
-                .Add(New CodeSnippetExpression("DGTablStyle.MappingName =" & Chr(34) & "UserTable" & Chr(34)))
-                .Add(New CodeSnippetExpression("DGTablStyle.ReadOnly = True "))
+                .Add(New CodeSnippetExpression("DGtableStyle.MappingName =" & Chr(34) & "UserTable" & Chr(34)))
+                .Add(New CodeSnippetExpression("DGtableStyle.ReadOnly = True "))
                 ' FormatGrid runs later and adds a style for "UserTable" again. TableStyles.Add
                 ' rejects a duplicate mapping name, so every Add is preceded by Clear.
                 .Add(New CodeSnippetExpression("MyGrid.TableStyles.Clear"))
-                .Add(New CodeSnippetExpression("MyGrid.TableStyles.Add(DGTablStyle)"))
+                .Add(New CodeSnippetExpression("MyGrid.TableStyles.Add(DGtableStyle)"))
 
                 If myAccessApp.Forms(frmName).RecordSource = vbNullString Then
                     ' A form with no record source gets a placeholder query that must be edited

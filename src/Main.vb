@@ -226,12 +226,17 @@ Partial Module Main
                 ProjStream.Write(vbTab & vbTab & "<Include>" & vbCrLf)
 
                 ' An empty list has upper bound -1, so its loop runs zero times while the other
-                ' list is still written. Each name gets ".vb" appended, so names must be passed
-                ' without an extension.
+                ' list is still written. Each form name gets ".vb" and ".Designer.vb" appended, so
+                ' names must be passed without an extension.
                 For i As Long = 0 To fList.GetUpperBound(0)
                     ProjStream.Write(vbTab & vbTab & vbTab & "<File" & vbCrLf)
                     ProjStream.Write(vbTab & vbTab & vbTab & vbTab & "RelPath = """ & fList(i) & ".vb" & """" & vbCrLf)
                     ProjStream.Write(vbTab & vbTab & vbTab & vbTab & "SubType = ""Form""" & vbCrLf)
+                    ProjStream.Write(vbTab & vbTab & vbTab & vbTab & "BuildAction = ""Compile""" & vbCrLf)
+                    ProjStream.Write(vbTab & vbTab & vbTab & "/>" & vbCrLf)
+                    ProjStream.Write(vbTab & vbTab & vbTab & "<File" & vbCrLf)
+                    ProjStream.Write(vbTab & vbTab & vbTab & vbTab & "RelPath = """ & fList(i) & ".Designer.vb" & """" & vbCrLf)
+                    ProjStream.Write(vbTab & vbTab & vbTab & vbTab & "SubType = ""Code""" & vbCrLf)
                     ProjStream.Write(vbTab & vbTab & vbTab & vbTab & "BuildAction = ""Compile""" & vbCrLf)
                     ProjStream.Write(vbTab & vbTab & vbTab & "/>" & vbCrLf)
                 Next

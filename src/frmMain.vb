@@ -116,8 +116,8 @@ Public Class frmMain
 #Region " Form_Load --> Here the form initializes"
 
     ''' <summary>
-    ''' Conversion stays disabled until a database is listed. The DAO, flat text box and string
-    ''' options all start checked.
+    ''' Conversion stays disabled until a database is listed. The DAO, generic DAL, flat text box
+    ''' and string options all start checked.
     ''' </summary>
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim appUser As String
@@ -130,6 +130,7 @@ Public Class frmMain
             mnConvertTB.Checked = True
             MnInitStrings.Checked = True
             modConversionEngine.InitStrings = True
+            MnDAL.Checked = Not modConversionEngine.ADOMode
             bOutPath.Enabled = False
 #End Region
 
@@ -354,14 +355,10 @@ MsgBoxStyle.Critical, "Welbezo MS Access Converter")
 
             ' Translate forms and modules
             Me.TopMost = True
-            ' Forms are converted before modules. The window stays on top until the project files
-            ' are written.
+            ' Forms are converted before modules. The window stays on top while they are
+            ' converted.
             Translate_Forms()
             Translate_Modules()
-
-            ' Project files are written after all items, so they can list every selected form and
-            ' module.
-            Main.GenerateProjectFiles(selForms, selModules, txtPath.Text, stringOP)
             Me.TopMost = False
 
             ' set progress gauge to zero
@@ -385,6 +382,10 @@ MsgBoxStyle.Critical, "Welbezo MS Access Converter")
 "Please locate the support files - modCompatibility.vb and App.config, and add them to your project.", _
 MsgBoxStyle.Information, "Evolution File Copy Error")
             End Try
+
+            ' Project files are written after all items and the support files, so they can list
+            ' every selected form and module, and modCompatibility.vb.
+            Main.GenerateProjectFiles(selForms, selModules, txtPath.Text, stringOP)
 
 
             Me.Cursor = Cursors.Default
@@ -937,9 +938,9 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
             ' cycle through each line of the module
             ' and collect the procedure names
             For lineidx = 1 To myAccessApp.Modules(ModName).CountOfLines
-                ' This pass only collects procedure names. Once a name is recorded, lineidx jumps
-                ' past that procedure by ProcCountLines + 2, and Next adds one more. The loop
-                ' bound is read once, when the loop starts.
+                ' This pass only collects procedure names. Once a name is recorded, lineidx moves
+                ' to the procedure's last line, so Next lands on the first line of the next one.
+                ' The loop bound is read once, when the loop starts.
                 If Not myAccessApp.Modules(ModName). _
                                         ProcOfLine(lineidx, Nothing) Is Nothing Then
                     FunctionName = myAccessApp.Modules(ModName). _
@@ -952,7 +953,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                         ' This uses the number of lines in the last procedure
                         ' coz the FindNextFunction doesn't
                         lineidx += myAccessApp.Modules(ModName). _
-                                        ProcCountLines(FunctionName, Nothing) + 2
+                                        ProcCountLines(FunctionName, Nothing) - 1
                     End If
 
                 End If
@@ -1006,9 +1007,9 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
 
                 Dim varName As String = String.Empty
 
-                If InStr(parameter, "_", CompareMethod.Text) > 0 Then
+                If parameter.TrimEnd.EndsWith("_") Then
                     ' Continued header lines are joined with their underscores removed until a
-                    ' line has no "_". For example, "Sub A(x As Long, _" plus "y As Long)" gives
+                    ' line does not end in "_". For example, "Sub A(x As Long, _" plus "y As Long)" gives
                     ' "Sub A(x As Long,y As Long)".
                     varName = varName & parameter.TrimEnd("_")
                     varName = varName.Trim
@@ -1016,7 +1017,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                         intcount = intcount + 1
                         parameter = myAccessApp.Modules(ModName).Lines(intcount, 1)
                         varName = varName & parameter.Replace("_", "").Trim
-                    Loop While (InStr(myAccessApp.Modules(ModName).Lines(intcount, 1), "_", CompareMethod.Text) <> 0)
+                    Loop While myAccessApp.Modules(ModName).Lines(intcount, 1).TrimEnd.EndsWith("_")
                     parameter = varName
                 End If
 
@@ -1277,12 +1278,13 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
     ' convert DAO code or leave it.
     Private Sub mnDAO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnDAO.Click
         ' The DAL option is only available while DAO conversion is on, and turning DAO off
-        ' unchecks it.
+        ' unchecks it. ADOMode follows the DAL tick.
         mnDAO.Checked = Not (mnDAO.Checked)
         modConversionEngine.chkDAO = mnDAO.Checked
 
         MnDAL.Enabled = mnDAO.Checked
         If mnDAO.Checked = False Then MnDAL.Checked = False
+        modConversionEngine.ADOMode = Not (MnDAL.Checked)
 
     End Sub
 

@@ -23,9 +23,12 @@ Partial Module Main
         Dim arrbutton As New ArrayList
         Dim ctrlgroupList As New ArrayList
         Try
-            ' ColorArray and CtrlList start empty for each form.
+            ' ColorArray, CtrlList and the binding lists start empty for each form.
             ColorArray = New ArrayList
             CtrlList.Clear()
+            TBoxControlSource.Clear()
+            CtrlBinding.Clear()
+            ComboRowsource.Clear()
             Dim uCompileUnit As New CodeCompileUnit
             Dim cmbCount As Integer
             Dim grpCtrlCount As Integer
@@ -436,7 +439,7 @@ Partial Module Main
                             ' Each entry is "GroupName,ChildName,Left,Top", with left and top in
                             ' pixels relative to the group. Example: a child at left 2000 twips in
                             ' a group at left 1400 twips gives 133.33 - 93.33 = 40.
-                            ctrlgroupList.Add(myCtrl.Name.Replace(" ", "_") & "," & subCtrl.Name.Replace(" ", "_") & "," & ((subCtrl.left) / 15 - myCtrl.left / 15) & "," & ((subCtrl.top / 15) - myCtrl.top / 15))
+                            ctrlgroupList.Add(myCtrl.Name.Replace(" ", "_") & "," & subCtrl.Name & "," & ((subCtrl.left) / 15 - myCtrl.left / 15) & "," & ((subCtrl.top / 15) - myCtrl.top / 15))
                             grpCtrlCount += 1
                         Next
 
@@ -743,7 +746,7 @@ Fondit:
                                                       New CodeThisReferenceExpression, ctrl.Name.Replace(" ", "_") & ".top"), _
                                                       New CodePrimitiveExpression(((ctrl.top) / 15) * YFactor)))
                         End If
-                        If tabgrptrue = False Then
+                        If tabgrptrue = False And tabcreated = False Then
                             method1.Statements.Add(New CodeAssignStatement( _
                                                            New CodeFieldReferenceExpression( _
                                                                 New CodeThisReferenceExpression, ctrl.Name.Replace(" ", "_") & ".left"), _
@@ -990,7 +993,7 @@ Fondit:
                                                       New CodeThisReferenceExpression, ctrl.Name.Replace(" ", "_") & ".top"), _
                                                       New CodePrimitiveExpression(((ctrl.top) / 15) * YFactor)))
                         End If
-                        If tabgrptrue = False Then
+                        If tabgrptrue = False And tabcreated = False Then
                             method1.Statements.Add(New CodeAssignStatement( _
                                            New CodeFieldReferenceExpression( _
                                                 New CodeThisReferenceExpression, ctrl.Name.Replace(" ", "_") & ".left"), _
@@ -1102,7 +1105,7 @@ Fondit:
                                                       New CodeThisReferenceExpression, ctrl.Name.Replace(" ", "_") & ".top"), _
                                                       New CodePrimitiveExpression(((ctrl.top) / 15) * YFactor)))
                         End If
-                        If tabgrptrue = False Then
+                        If tabgrptrue = False And tabcreated = False Then
                             method1.Statements.Add(New CodeAssignStatement( _
                                            New CodeFieldReferenceExpression( _
                                                 New CodeThisReferenceExpression, ctrl.Name.Replace(" ", "_") & ".left"), _
@@ -1752,7 +1755,7 @@ Fondit:
                                                       New CodePrimitiveExpression(((ctrl.top) / 15) * YFactor)))
                         End If
 
-                        If tabgrptrue = False Then
+                        If tabgrptrue = False And tabcreated = False Then
                             method1.Statements.Add(New CodeAssignStatement( _
                                            New CodeFieldReferenceExpression( _
                                                 New CodeThisReferenceExpression, ctrl.Name.Replace(" ", "_") & ".left"), _
@@ -1803,7 +1806,7 @@ Fondit:
                     AddMybmbAdapt.Attributes = MemberAttributes.FamilyAndAssembly
                     class1.Members.Add(AddMybmbAdapt)
                     Dim addMybmbConn As New CodeMemberField("SQLConnection", "MyBmbConn")
-                    AddMybmb.Attributes = MemberAttributes.FamilyAndAssembly
+                    addMybmbConn.Attributes = MemberAttributes.FamilyAndAssembly
                     class1.Members.Add(addMybmbConn)
                 End If
 

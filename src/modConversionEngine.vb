@@ -963,19 +963,19 @@ checkline:
                 MyArray = tempstr.Split(",") ' Replace DoCmd statements with appropriate .NET commands
                 ' A quote in the first piece means the form name is written as a literal.
                 If InStr(MyArray(0), Chr(34), CompareMethod.Text) > 0 Then
+                    FrmArray = tempstr.Split(Chr(34))
+                    FormName = FrmArray(1)
                     If MyArray.GetUpperBound(0) > 5 Then
                         OpenArgs = MyArray(6)
-                        FrmArray = tempstr.Split(Chr(34))
-                        FormName = FrmArray(1)
-                        tempstr = "Dim MyFrm" & frmName & " As New " & frmName
+                        tempstr = "Dim MyFrm" & FormName & " As New " & FormName
                         If Not OpenArgs = "" Then
-                            tempstr &= vbCrLf & "MyFrm" & frmName & ".propOpenArgs = " & OpenArgs
+                            tempstr &= vbCrLf & "MyFrm" & FormName & ".propOpenArgs = " & OpenArgs
                         End If
                     Else
 
-                        tempstr = "Dim MyFrm" & frmName & " As New " & frmName
+                        tempstr = "Dim MyFrm" & FormName & " As New " & FormName
                     End If
-                    tempstr &= vbCrLf & "MyFrm" & frmName & ".ShowDialog(Me)"
+                    tempstr &= vbCrLf & "MyFrm" & FormName & ".ShowDialog(Me)"
                 Else
                     Dim frm As String = String.Empty
                     Dim openstr As String = String.Empty

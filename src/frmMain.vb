@@ -333,8 +333,8 @@ MsgBoxStyle.Critical, "Welbezo MS Access Converter")
 
             stringOP = dlgFind.FileName
             ' The project name is the file name without its folder and ".mdb". For example,
-            ' C:\Data\Shop.mdb gives "Shop".
-            stringOP = stringOP.Substring(stringOP.LastIndexOf("\") + 1).Replace(".mdb", "")
+            ' C:\Data\Shop.mdb and /data/Shop.mdb both give "Shop".
+            stringOP = stringOP.Substring(stringOP.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1).Replace(".mdb", "")
             ' add selected forms to array for translation
 
             For i = 0 To lbForms.SelectedItems.Count - 1
@@ -645,7 +645,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                 If InStr(declaration, "Option", CompareMethod.Text) = 0 Then
 
                                     ' split the declarations into variable name and type
-                                    strStore = Split(declaration, "As", , CompareMethod.Text)
+                                    strStore = Regex.Split(declaration, "\bAs\b", RegexOptions.IgnoreCase)
                                     ubound = strStore.GetUpperBound(0)
                                     If ubound > 0 Then
                                         strVar = strStore(0)
@@ -674,7 +674,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                             Else
 
                                 ' split the declarations into variable name and type
-                                strStore = Split(declaration, "As", , CompareMethod.Text)
+                                strStore = Regex.Split(declaration, "\bAs\b", RegexOptions.IgnoreCase)
                                 ubound = strStore.GetUpperBound(0)
                                 If ubound > 0 Then
                                     strVar = strStore(0)
@@ -722,7 +722,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                     If InStr(declaration, "Option", CompareMethod.Text) = 0 Then
 
                                         ' typing option base variable so set it up
-                                        strStore = Split(declaration, "As", , CompareMethod.Text)
+                                        strStore = Regex.Split(declaration, "\bAs\b", RegexOptions.IgnoreCase)
                                         ubound = strStore.GetUpperBound(0)
                                         If ubound > 0 Then
                                             strVar = strStore(0)
@@ -746,7 +746,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                 Else
 
                                     ' At last a customer!
-                                    strStore = Split(declaration, "As", , CompareMethod.Text)
+                                    strStore = Regex.Split(declaration, "\bAs\b", RegexOptions.IgnoreCase)
                                     ubound = strStore.GetUpperBound(0)
                                     If ubound > 0 Then
                                         strVar = strStore(0)
@@ -791,7 +791,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                     If InStr(declaration, "Const", CompareMethod.Text) > 0 Then
                                         ' This is a constant declaration
                                         ' Split off the next bit
-                                        strStore = Split(declaration, "As", , CompareMethod.Text)
+                                        strStore = Regex.Split(declaration, "\bAs\b", RegexOptions.IgnoreCase)
                                         ubound = strStore.GetUpperBound(0)
                                         If ubound > 0 Then
                                             strVar = strStore(0)
@@ -816,7 +816,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                     Else
 
 
-                                        strStore = Split(declaration, "As", , CompareMethod.Text)
+                                        strStore = Regex.Split(declaration, "\bAs\b", RegexOptions.IgnoreCase)
                                         ubound = strStore.GetUpperBound(0)
                                         If ubound > 0 Then
                                             strVar = strStore(0)
@@ -839,7 +839,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                 End If
                             Else
                                 ' Split off the next bit
-                                strStore = Split(declaration, "As", , CompareMethod.Text)
+                                strStore = Regex.Split(declaration, "\bAs\b", RegexOptions.IgnoreCase)
                                 ubound = strStore.GetUpperBound(0)
                                 If ubound > 0 Then
                                     strVar = strStore(0)

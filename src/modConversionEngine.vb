@@ -104,7 +104,8 @@ Module modConversionEngine
                                 ByVal frmName As String) As String
 
         ' These Static locals keep their values from call to call, so state built while converting
-        ' one line is seen by the lines after it. They are reset only when procname changes, and
+        ' one line is seen by the lines after it. They are reset when a procedure's conversion
+        ' starts, that is when procname or frmName changes or lineno does not move forward.
         ' WhileFlag is not reset even then.
         Static WhileFlag As Boolean
         Static UpdateFlag As Boolean
@@ -127,6 +128,8 @@ Module modConversionEngine
         Dim ObjectVariable As String = String.Empty
         Dim thename As String = String.Empty
         Static ProcNameVar As String = String.Empty
+        Static FrmNameVar As String = String.Empty
+        Static LineNoVar As Integer
         Dim incount As Integer
         Dim i As Integer
         Dim Startchr As Integer
@@ -144,14 +147,16 @@ Module modConversionEngine
             ' the Access App that allows the parsecode to access and manipulate Access 
             ' functions and objects, and the form name of the Access Form to be converted.
 
-            If ProcNameVar <> procname Then
+            If ProcNameVar <> procname Or FrmNameVar <> frmName Or lineno <= LineNoVar Then
                 ' A new procedure starts with an empty object list and no pending closing code.
                 TActionVar = ""
                 readonlyflag = False
                 ProcNameVar = procname
+                FrmNameVar = frmName
                 TObjectList.Clear()
                 Array.Clear(ModeArray, 0, 100)
             End If
+            LineNoVar = lineno
             traceline = theline
 
             If InStr(traceline.ToLower, "openrecordset", CompareMethod.Text) > 0 Then
@@ -380,6 +385,7 @@ Module modConversionEngine
                                 traceline = "		Dim myDS" & ObjectVariable & " as new Dataset()" & vbCrLf
                                 traceline &= "		Dim myDR" & ObjectVariable & " As DataRow" & vbCrLf
                                 traceline &= "		myDS" & ObjectVariable & " = GetDataSet" & thename & ",""myTable"")" & vbCrLf
+                                traceline &= "		Dim myDT" & ObjectVariable & " as Datatable" & vbCrLf
                                 traceline &= "		myDT" & ObjectVariable & " = myDS" & ObjectVariable & ".Tables(0)" & vbCrLf
 
                             End If
@@ -469,14 +475,10 @@ Module modConversionEngine
                                     traceline &= "		Dim myDS" & ObjectVariable & " as new Dataset()" & vbCrLf
                                     traceline &= "		Dim myDR" & ObjectVariable & " As DataRow" & vbCrLf
                                     traceline &= "		MyAdapter" & ObjectVariable & ".Fill(myDS" & ObjectVariable & ", ""myDS" & ObjectVariable & """)" & vbCrLf
-                                ElseIf ADOMode = True Then
-
-                                    traceline = "myAdapter" & ObjectVariable & " = New SqlDataAdapter" & thename & ",myConn" & ObjectVariable & ")" & vbCrLf
-                                    traceline &= "		 myDS" & ObjectVariable & " = new Dataset()" & vbCrLf
-                                    traceline &= "		MyAdapter" & ObjectVariable & ".Fill(myDS" & ObjectVariable & ", ""myDS" & ObjectVariable & """)" & vbCrLf
                                 Else
 
-                                    traceline = "		myDS" & ObjectVariable & " = new Dataset()" & vbCrLf
+                                    traceline = "		Dim myDS" & ObjectVariable & " as new Dataset()" & vbCrLf
+                                    traceline &= "		Dim myDR" & ObjectVariable & " As DataRow" & vbCrLf
                                     traceline &= "		myDS" & ObjectVariable & " = GetDataSet" & thename & ",""myTable"")"
                                 End If
                             Else

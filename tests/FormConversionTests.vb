@@ -142,4 +142,37 @@ End Sub"))
         Assert.Contains("MyFrmInvoices.propOpenArgs =  ""42""", code)
         Assert.DoesNotContain("MyFrmCustomers", code)
     End Sub
+
+    <Fact>
+    Public Sub DeclaresTheDatasetsOfSameNamedProceduresInEachForm()
+        Const Save As String = "
+Private Sub cmdSave_Click()
+    Dim rs As Recordset
+    Set rs = CurrentDb.OpenRecordset(""SELECT * FROM Staff"", dbOpenDynaset)
+    rs.Edit
+    rs!Name = ""Saved""
+    rs.Update
+End Sub"
+        ' Depots' procedure starts below the line where Staff's ends.
+        Dim run As New Conversion(Conversion.Form("Staff", "", Header, Save),
+            Conversion.Form("Depots", "", Header, "
+' Depots
+'
+'
+'
+'
+'
+'
+'
+'
+" & Save))
+        run.Convert({"Staff", "Depots"}, {})
+        Dim again As New Conversion(Conversion.Form("Depots", "", Header, Save))
+        again.Convert({"Depots"}, {})
+
+        For Each code As String In {run.Output("Staff.vb"), run.Output("Depots.vb"), again.Output("Depots.vb")}
+            Assert.Contains("Dim myDSrs as new Dataset()", code)
+            Assert.Contains("Dim myDRrs As DataRow", code)
+        Next
+    End Sub
 End Class

@@ -133,9 +133,8 @@ Partial Friend Module Main
                 ColHeadFor.Append("Me." & ThisColHead & "DataGridViewTextBoxColumn,")
             Next
             ' This drops the trailing comma left by the loop above. With no visible columns the
-            ' builder is empty, so Remove(-1, 1) throws and control jumps to the Catch after the
-            ' grid's first statements have already been added.
-            ColHeadFor = ColHeadFor.Remove(ColHeadFor.Length - 1, 1)
+            ' builder is empty and the grid gets no columns.
+            If ColHeadFor.Length > 0 Then ColHeadFor = ColHeadFor.Remove(ColHeadFor.Length - 1, 1)
             InitializeMethod.Statements.Add( _
                                   (New CodeDom.CodeSnippetExpression("Me.MyGrid.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {" & ColHeadFor.ToString & "})")))
 

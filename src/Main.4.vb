@@ -59,19 +59,19 @@ Partial Module Main
                     strLine = myAccessApp.Forms(frmName).Module.Lines(i, 1)
                     Call ISRecordset(strLine)
 
-                    ' InStr with Text comparison is a case-insensitive substring test. Lines
-                    ' without "Dim", such as Private or Public declarations, fall through to the
+                    ' Only lines that start with the word Dim, in any case, are declarations here.
+                    ' Other lines, such as Private or Public declarations, fall through to the
                     ' comment check below.
-                    If (InStr(strLine, "Dim", CompareMethod.Text) > 0) Then
+                    If Regex.IsMatch(strLine, "^\s*Dim\s", RegexOptions.IgnoreCase) Then
                         If (InStr(strLine, ",", CompareMethod.Text) = 0) Then
                             ' A declaration with no type, or typed as Variant, becomes an Object
                             ' field.
-                            If ((InStr(strLine, "As", CompareMethod.Text) = 0) Or _
+                            If ((Not Regex.IsMatch(strLine, "\bAs\b", RegexOptions.IgnoreCase)) Or _
                                 (InStr(strLine, "Variant", CompareMethod.Text) > 0)) Then
                                 If (InStr(strLine, "Option", CompareMethod.Text) = 0) Then
                                     ' "Dim x As Variant" splits into "Dim x " and "Variant". With
                                     ' no "As ", the whole line is the name part.
-                                    dummy = Split(strLine, "As ", -1, CompareMethod.Text)
+                                    dummy = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
                                     j = dummy.GetUpperBound(0)
                                     If j > 0 Then
                                         strRemainder = CStr(dummy(0))
@@ -79,10 +79,10 @@ Partial Module Main
                                     Else
                                         strRemainder = strLine
                                     End If
-                                    ' Each pass drops the first four characters, which assumes the
-                                    ' text starts with "Dim ", e.g. "Dim x " becomes "x ".
-                                    While (InStr(strRemainder, "Dim", CompareMethod.Text) > 0)
-                                        strRemainder = strRemainder.Remove(0, 4)
+                                    ' The leading word Dim and its space are dropped, e.g. "Dim x "
+                                    ' becomes "x ".
+                                    While Regex.IsMatch(strRemainder, "^\s*Dim\s", RegexOptions.IgnoreCase)
+                                        strRemainder = strRemainder.TrimStart.Remove(0, 4)
                                     End While
                                     ' The translation note follows an apostrophe, VB's comment
                                     ' marker, so it trails the Object type in the output.
@@ -91,14 +91,14 @@ Partial Module Main
                                     codeProject.Members.Add(cmfDim1)
                                 End If
                             Else
-                                dummy = Split(strLine, "As ", -1, CompareMethod.Text)
+                                dummy = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
                                 j = dummy.GetUpperBound(0)
                                 ' A line with no "As " separator adds no field here.
                                 If j > 0 Then
                                     strRemainder = CStr(dummy(0))
                                     strDeclaration = CStr(dummy(1))
-                                    While (InStr(strRemainder, "Dim", CompareMethod.Text) > 0)
-                                        strRemainder = strRemainder.Remove(0, 4)
+                                    While Regex.IsMatch(strRemainder, "^\s*Dim\s", RegexOptions.IgnoreCase)
+                                        strRemainder = strRemainder.TrimStart.Remove(0, 4)
                                     End While
                                     strDeclaration = ParseLine(strDeclaration)
                                     Dim cmfDim2 As New CodeDom.CodeMemberField(strDeclaration, strRemainder)
@@ -115,10 +115,10 @@ Partial Module Main
                             intcount = stritems.GetUpperBound(0)
                             For k = 0 To intcount
                                 strLine = stritems(k)
-                                If ((InStr(strLine, "As", CompareMethod.Text) = 0) Or _
+                                If ((Not Regex.IsMatch(strLine, "\bAs\b", RegexOptions.IgnoreCase)) Or _
                                     (InStr(strLine, "Variant", CompareMethod.Text) > 0)) Then
                                     If (InStr(strLine, "Option", CompareMethod.Text) = 0) Then
-                                        dummy = Split(strLine, "As ", -1, CompareMethod.Text)
+                                        dummy = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
                                         j = dummy.GetUpperBound(0)
                                         If j > 0 Then
                                             strRemainder = CStr(dummy(0))
@@ -126,21 +126,21 @@ Partial Module Main
                                         Else
                                             strRemainder = strLine
                                         End If
-                                        While (InStr(strRemainder, "Dim", CompareMethod.Text) > 0)
-                                            strRemainder = strRemainder.Remove(0, 4)
+                                        While Regex.IsMatch(strRemainder, "^\s*Dim\s", RegexOptions.IgnoreCase)
+                                            strRemainder = strRemainder.TrimStart.Remove(0, 4)
                                         End While
                                         Dim cmfDimAs1 As New CodeDom.CodeMemberField("Object'Translation Error-'Variant' is no longer a supported type; use the 'Object' type instead.", strRemainder)
                                         cmfDimAs1.Attributes = CodeDom.MemberAttributes.Private
                                         codeProject.Members.Add(cmfDimAs1)
                                     End If
                                 Else
-                                    dummy = Split(strLine, "As ", -1, CompareMethod.Text)
+                                    dummy = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
                                     j = dummy.GetUpperBound(0)
                                     If j > 0 Then
                                         strRemainder = CStr(dummy(0))
                                         strDeclaration = CStr(dummy(1))
-                                        While (InStr(strRemainder, "Dim", CompareMethod.Text) > 0)
-                                            strRemainder = strRemainder.Remove(0, 4)
+                                        While Regex.IsMatch(strRemainder, "^\s*Dim\s", RegexOptions.IgnoreCase)
+                                            strRemainder = strRemainder.TrimStart.Remove(0, 4)
                                         End While
                                         strDeclaration = ParseLine(strDeclaration)
                                         Dim cmfDimAs2 As New CodeDom.CodeMemberField(strDeclaration, strRemainder)
@@ -156,7 +156,7 @@ Partial Module Main
                         ' apostrophes removed, as comments on the generated class. Blank lines and
                         ' other statements are dropped.
                         If strLine.Trim().StartsWith("'") Then
-                            codeProject.Comments.Add(New CodeDom.CodeCommentStatement(strLine.TrimStart("'"c)))
+                            codeProject.Comments.Add(New CodeDom.CodeCommentStatement(strLine.Trim().TrimStart("'"c)))
                         End If
                     End If
                 Next
@@ -181,6 +181,7 @@ Partial Module Main
             ' Cleanup runs even after a generation error, because that error is only reported in
             ' the inner handler.
             Call CodeCleanup(path & fname)
+            CodeFormDeclarationParser = codeProject
         Catch errX As Exception
             ' Any failure while reading the Access module is reported here instead of being
             ' rethrown.

@@ -40,11 +40,11 @@ Partial Module Main
                 For myproc = 1 To myAccessApp.Forms(frmName).Module.CountOfLines
                     If Not myAccessApp.Forms(frmName).Module.ProcOfLine(myproc, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc) Is Nothing Then
                         StrProcName = myAccessApp.Forms(frmName).Module.ProcOfLine(myproc, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc)
-                        If InStr(TableList, StrProcName) = 0 Then
+                        If InStr("," & TableList, "," & StrProcName & ",") = 0 Then
                             TableList = TableList & StrProcName & ","
                             ' Skipping to the procedure's last line means each procedure is found
                             ' once, and Next lands on the first line of the next one. The InStr
-                            ' check also stops a name from being listed twice.
+                            ' check on the whole name also stops a name from being listed twice.
                             myproc = myproc + myAccessApp.Forms(frmName).Module.ProcCountLines(StrProcName, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc) - 1
                         End If
                     End If
@@ -213,6 +213,7 @@ BypassReturnTypes:
                                                 ' Substring(0, 1) = "b".
                                                 Dim ParamType As String = ParamString.Substring(InStr(ParamString, " As ") + 3, Len(ParamString) - InStr(ParamString, " As ") - 3)
                                                 ParamString = ParamString.Substring(0, InStr(ParamString, " As ") - 1)
+                                                ParamString = Regex.Replace(ParamString, "^\s*((ByVal|ByRef|Optional)\s+)*", "", RegexOptions.IgnoreCase)
                                                 ' Option Compare Text makes these matches
                                                 ' case-insensitive. Types not listed are passed
                                                 ' through by name.
@@ -342,10 +343,9 @@ BypassReturnTypes:
 
                             'BEGIN ADDING BINDING MANAGER BASE
                             Try
-                                ' And binds tighter than AndAlso, so the Count test runs only when
-                                ' CtrlBinding is not Nothing.
+                                ' AndAlso runs the Count test only when CtrlBinding is not Nothing.
                                 If Not IsNothing(CtrlBinding) _
-                                        AndAlso formtype = 0 And CtrlBinding.Count > 0 Then
+                                        AndAlso formtype = 0 AndAlso CtrlBinding.Count > 0 Then
                                     AddBindingManagerBase(myAccessApp, StrProName, MyLine, NumberofRows, M_Method, Tmod, OPTparam)
                                 End If
                                 If Not IsNothing(ComboRowsource) Then
@@ -372,9 +372,9 @@ BypassReturnTypes:
                         If STRNextProcName <> String.Empty Then
                             Try
                                 ' Every procedure except the last is read from the line after its
-                                ' declaration up to and including the start line of the next
-                                ' procedure.
-                                For myproc = procbodystartline + 1 To myAccessApp.Forms(frmName).Module.ProcStartLine(STRNextProcName, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc)
+                                ' declaration up to the line before its End line, which is the
+                                ' line before the start line of the next procedure.
+                                For myproc = procbodystartline + 1 To myAccessApp.Forms(frmName).Module.ProcStartLine(STRNextProcName, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc) - 2
                                     CodeLine = myAccessApp.Forms(frmName).Module.Lines(myproc, 1)
 
                                     CodeLine = ParseDecLines(CodeLine)
@@ -400,7 +400,7 @@ BypassReturnTypes:
                             End Try
                         Else
                             Try
-                                For myproc = procbodystartline + 1 To myAccessApp.Forms(frmName).Module.ProcCountLines(StrProcName, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc) + procbodystartline - 2
+                                For myproc = procbodystartline + 1 To myAccessApp.Forms(frmName).Module.ProcCountLines(StrProcName, Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc) + StartLineNum - 2
                                     CodeLine = myAccessApp.Forms(frmName).Module.Lines(myproc, 1)
                                     CodeLine = ParseDecLines(CodeLine)
 
@@ -434,9 +434,10 @@ BypassReturnTypes:
                     MsgBox("Error processing Procedures in CodeFormProcParser " & ex.Message)
                 End Try
 
-            Else
-                ' With no procedures in the module, a Load handler is built only to hold the
-                ' colour, grid, control source and binding setup.
+            End If
+            If InStr("," & TableList & ",", ",Form_Open,") = 0 Then
+                ' With no Form_Open procedure in the module, a Load handler is built only to hold
+                ' the colour, grid, control source and binding setup.
                 Dim LoadTmod, LoadOPTparam As Array
                 Dim M_LoadEvent As New CodeDom.CodeMemberMethod
 
@@ -455,7 +456,7 @@ BypassReturnTypes:
                 End If
 
                 If Not IsNothing(CtrlBinding) _
-                    AndAlso formtype = 0 And CtrlBinding.Count > 0 Then
+                    AndAlso formtype = 0 AndAlso CtrlBinding.Count > 0 Then
                     AddBindingManagerBase(myAccessApp, StrProName, MyLine, NumberofRows, M_LoadEvent, LoadTmod, LoadOPTparam)
                 End If
                 If Not IsNothing(ComboRowsource) Then

@@ -23,12 +23,14 @@ Partial Friend Module Main
             With MyMember.Statements
                 .Add(New CodeSnippetExpression(ControlChars.NewLine & "'Start of Control Data Source Bindings"))
                 .Add(New CodeSnippetExpression("MyBMBConn = new SQLConnection(configurationsettings.AppSettings(" & Chr(34) & "SQLConnect" & Chr(34) & "))"))
-                ' RecordSource is placed inside a quoted string literal with every ";" removed.
-                .Add(New CodeSnippetExpression("MyBmbAdapt = new SQLDataAdapter(" & Chr(34) & myAccessApp.Forms(frmName).RecordSource.Replace(";", "") & Chr(34) & ",MyBmbConn)"))
+                ' RecordSource is placed inside a quoted string literal with every ";" removed and
+                ' every quote doubled.
+                .Add(New CodeSnippetExpression("MyBmbAdapt = new SQLDataAdapter(" & Chr(34) & myAccessApp.Forms(frmName).RecordSource.Replace(";", "").Replace(Chr(34), Chr(34) & Chr(34)) & Chr(34) & ",MyBmbConn)"))
                 .Add(New CodeSnippetExpression("MyBmbConn.Open()"))
 
                 .Add(New CodeSnippetExpression("MyBmbDS = New DataSet"))
                 .Add(New CodeSnippetExpression("MyBmbAdapt.Fill(MyBmbDS)"))
+                .Add(New CodeSnippetExpression("MyBmbConn.Close()"))
 
                 ''Add all Bindings for the DataBindings object
                 myArray = CtrlBinding.ToArray()

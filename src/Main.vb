@@ -140,8 +140,8 @@ Partial Module Main
             ProjStream.Write(vbTab & vbTab & vbTab & "ApplicationIcon = """"" & vbCrLf)
             ProjStream.Write(vbTab & vbTab & vbTab & "AssemblyKeyContainerName = """"" & vbCrLf)
             ' mdbname already holds the ".vbproj" suffix here, so this and RootNamespace both
-            ' receive e.g. "orders.vbproj".
-            ProjStream.Write(vbTab & vbTab & vbTab & "AssemblyName = """ & mdbname & """" & vbCrLf)
+            ' take the name without it, e.g. "orders".
+            ProjStream.Write(vbTab & vbTab & vbTab & "AssemblyName = """ & IO.Path.GetFileNameWithoutExtension(mdbname) & """" & vbCrLf)
             ProjStream.Write(vbTab & vbTab & vbTab & "AssemblyOriginatorKeyFile = """"" & vbCrLf)
             ProjStream.Write(vbTab & vbTab & vbTab & "AssemblyOriginatorKeyMode = ""None""" & vbCrLf)
             ProjStream.Write(vbTab & vbTab & vbTab & "DefaultClientScript = ""JScript""" & vbCrLf)
@@ -154,7 +154,7 @@ Partial Module Main
             ProjStream.Write(vbTab & vbTab & vbTab & "OptionCompare = ""Binary""" & vbCrLf)
             ProjStream.Write(vbTab & vbTab & vbTab & "OptionExplicit = ""On""" & vbCrLf)
             ProjStream.Write(vbTab & vbTab & vbTab & "OptionStrict = ""Off""" & vbCrLf)
-            ProjStream.Write(vbTab & vbTab & vbTab & "RootNamespace = """ & mdbname & """" & vbCrLf)
+            ProjStream.Write(vbTab & vbTab & vbTab & "RootNamespace = """ & IO.Path.GetFileNameWithoutExtension(mdbname) & """" & vbCrLf)
             ProjStream.Write(vbTab & vbTab & ">" & vbCrLf)
             ProjStream.Write(vbTab & vbTab & vbTab & "<Config" & vbCrLf)
             ProjStream.Write(vbTab & vbTab & vbTab & "Name = ""Debug""" & vbCrLf)
@@ -274,6 +274,7 @@ Partial Module Main
 
             ProjStream.Flush()
             ProjStream.Close()
+            GenerateProjectFiles = True
         Catch ex As Exception
             MsgBox("Error Creating Project Files.", MsgBoxStyle.Exclamation, "Evolution Error")
         End Try

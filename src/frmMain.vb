@@ -198,6 +198,7 @@ Public Class frmMain
             Try
                 AccessApp.OpenCurrentDatabase(Me.dlgFind.FileName)
             Catch ex As Exception
+                AccessApp.Quit()
                 Me.Cursor = Cursors.Default
                 MsgBox("This Database cannot be opened. Check that it is the correct version type (Access 2000)",
                        MsgBoxStyle.Exclamation, "Error Opening Database")
@@ -262,9 +263,10 @@ Public Class frmMain
 
             'close the db if open
             Try
-                ' The database is closed before the reference is dropped. GC.Collect lets the
-                ' runtime release the Access COM object.
+                ' The database is closed and Access quit before the reference is dropped.
+                ' GC.Collect lets the runtime release the Access COM object.
                 AccessApp.CloseCurrentDatabase()
+                AccessApp.Quit()
                 AccessApp.CurrentDb.Close()
                 AccessApp = Nothing
                 GC.Collect()
@@ -513,7 +515,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                     Dim mystream As New StreamWriter(txtPath.Text & modName & ".tmp")
 
                     ' Code is written to "<module>.tmp". CodeCleanup then gets the path without an
-                    ' extension. Errors during generation are discarded, but the stream is still
+                    ' extension. Errors during generation are reported, and the stream is still
                     ' closed and cleanup still runs.
                     Try
 
@@ -525,7 +527,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                      myCodeCompileUnit, mystream, _
                                      Nothing)
                     Catch ex As Exception
-
+                        MsgBox("Error Creating Compile Unit - " & ex.Message)
                     Finally
                         mystream.Close()
 
@@ -541,6 +543,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                 myAccessApp.DoCmd.Close(Access.AcObjectType.acModule, modName, _
                                         Access.AcCloseSave.acSaveNo)
                 ' close application
+                myAccessApp.Quit()
                 myAccessApp = Nothing
                 ' One step on the overall bar per selected module.
                 prgMain.Increment(1)
@@ -629,7 +632,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                     ' if we are dimming a variable
                     ' check if we need to deal with Option Base statement
                     ' or a Variant data type
-                    If InStr(declaration, "Dim", CompareMethod.Text) > 0 Then
+                    If Regex.IsMatch(declaration, "^\s*Dim\s", RegexOptions.IgnoreCase) Then
 
                         ' look for multi-declarations and deal with them somewhere else
                         If InStr(declaration, ",", CompareMethod.Text) = 0 Then
@@ -637,7 +640,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                             ' single variable per line
                             ' check if we need to deal with Option Base statement
                             ' or a Variant data type
-                            If InStr(declaration, "As", CompareMethod.Text) = 0 Or _
+                            If Not Regex.IsMatch(declaration, "\bAs\b", RegexOptions.IgnoreCase) Or _
                                         InStr(declaration, "Variant", CompareMethod.Text) > 0 Then
 
                                 ' Lines containing "Option" are skipped so that Option statements
@@ -655,11 +658,10 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                     End If
 
                                     ' take the keyword out by removing the front elements
-                                    Do While (InStr(strVar, "Dim", CompareMethod.Text) > 0)
-                                        ' Remove(0, 4) assumes the keyword comes first. For
-                                        ' example, "Dim x " becomes "x ". The loop repeats while
-                                        ' "Dim" is still found anywhere in the text.
-                                        strVar = strVar.Remove(0, 4)
+                                    Do While Regex.IsMatch(strVar, "^\s*Dim\s", RegexOptions.IgnoreCase)
+                                        ' The leading word Dim and its space are dropped. For
+                                        ' example, "Dim x " becomes "x ".
+                                        strVar = strVar.TrimStart.Remove(0, 4)
                                     Loop
 
                                     ' write to the class vars we're generating
@@ -680,8 +682,8 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                     strVar = strStore(0)
                                     strType = strStore(1)
                                     ' take the keyword out by removing the front elements
-                                    Do While (InStr(strVar, "Dim", CompareMethod.Text) > 0)
-                                        strVar = strVar.Remove(0, 4)
+                                    Do While Regex.IsMatch(strVar, "^\s*Dim\s", RegexOptions.IgnoreCase)
+                                        strVar = strVar.TrimStart.Remove(0, 4)
                                     Loop
 
                                     ' now convert the variable type to the .NET equivalent
@@ -715,7 +717,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
 
                                 ' which kind of dec are we doing?
 
-                                If InStr(declaration, "As", CompareMethod.Text) = 0 Or _
+                                If Not Regex.IsMatch(declaration, "\bAs\b", RegexOptions.IgnoreCase) Or _
                                                 InStr(declaration, "Variant", CompareMethod.Text) > 0 Then
 
                                     ' are we doing an option base reference
@@ -732,8 +734,8 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                         End If
 
                                         ' take the keyword out by removing the front elements
-                                        Do While (InStr(strVar, "Dim", CompareMethod.Text) > 0)
-                                            strVar = strVar.Remove(0, 4)
+                                        Do While Regex.IsMatch(strVar, "^\s*Dim\s", RegexOptions.IgnoreCase)
+                                            strVar = strVar.TrimStart.Remove(0, 4)
                                         Loop
 
                                         ' Untyped or Variant parts of a multi-variable Dim line
@@ -752,8 +754,8 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                         strVar = strStore(0)
                                         strType = strStore(1)
                                         ' take the keyword out by removing the front elements
-                                        Do While (InStr(strVar, "Dim", CompareMethod.Text) > 0)
-                                            strVar = strVar.Remove(0, 4)
+                                        Do While Regex.IsMatch(strVar, "^\s*Dim\s", RegexOptions.IgnoreCase)
+                                            strVar = strVar.TrimStart.Remove(0, 4)
                                         Loop
 
                                         ' this should be expanded to cover all the types
@@ -781,7 +783,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                             ' do we have a constant?
                             ' yes - deal with that
                             ' no - is it an option base?
-                            If InStr(declaration, "As", CompareMethod.Text) = 0 Or _
+                            If Not Regex.IsMatch(declaration, "\bAs\b", RegexOptions.IgnoreCase) Or _
                                 InStr(declaration, "Variant", CompareMethod.Text) > 0 Then
 
                                 If InStr(declaration, "Option", CompareMethod.Text) = 0 Then
@@ -864,7 +866,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                             ' Comment lines become comments on the generated type, with their
                             ' leading apostrophes removed.
                             mytype.Comments.Add( _
-                            New CodeCommentStatement(declaration.TrimStart("'")))
+                            New CodeCommentStatement(declaration.Trim.TrimStart("'")))
 
                         End If
                     End If
@@ -946,9 +948,9 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                     FunctionName = myAccessApp.Modules(ModName). _
                                         ProcOfLine(lineidx, Nothing)
 
-                    ' Names already seen are found by a text search in the comma list, so the
-                    ' check ignores case.
-                    If InStr(strProcList, FunctionName, CompareMethod.Text) = 0 Then
+                    ' Names already seen are found by a text search for the whole name in the
+                    ' comma list, so the check ignores case.
+                    If InStr("," & strProcList, "," & FunctionName & ",", CompareMethod.Text) = 0 Then
                         strProcList = strProcList & FunctionName & ","
                         ' This uses the number of lines in the last procedure
                         ' coz the FindNextFunction doesn't
@@ -1056,6 +1058,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                                            Len(strVarArray) - InStr(strVarArray, " As ", CompareMethod.Text) - 3)
 
                             strVarArray = strVarArray.Substring(0, InStr(strVarArray, " As ", CompareMethod.Text) - 1)
+                            strVarArray = Regex.Replace(strVarArray, "^\s*((ByVal|ByRef|Optional)\s+)*", "", RegexOptions.IgnoreCase)
 
                             ' Common VBA type names map to framework types. Any other text is
                             ' passed through as a type name.
@@ -1099,6 +1102,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                     countArray = aryVarArray.GetUpperBound(0)
                     For lineidx = 0 To countArray
                         strVarArray = aryVarArray(lineidx)
+                        strVarArray = Regex.Replace(strVarArray, "^\s*((ByVal|ByRef|Optional)\s+)*", "", RegexOptions.IgnoreCase)
                         myPropDec.Parameters.Add( _
                                     New CodeParameterDeclarationExpression( _
                                          New CodeDom.CodeTypeReference(GetType(Object)), strVarArray))
@@ -1120,7 +1124,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
 
                 ' get the next line and start the bodyparse
                 For lineidx = intcount + 1 To myAccessApp.Modules(ModName). _
-                    ProcCountLines(FunctionName, Nothing) + intcount - 2
+                    ProcCountLines(FunctionName, Nothing) + myAccessApp.Modules(ModName).ProcStartLine(FunctionName, Nothing) - 2
 
                     parameter = myAccessApp.Modules(ModName). _
                         Lines(lineidx, 1).ToString
@@ -1196,7 +1200,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                 sBar.Text = "Converting " & frmName
 
                 ' open form
-                If frmName Is Nothing Then Exit Sub
+                If frmName Is Nothing Then myAccessApp.Quit() : Exit Sub
                 ' make sure it loaded correctly
                 If Not frmName = "" And Not frmName Is Nothing Then
 
@@ -1217,6 +1221,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
                 ' close database
                 myAccessApp.Application.CloseCurrentDatabase()
                 ' close application
+                myAccessApp.Quit()
                 myAccessApp = Nothing
 
             Next i

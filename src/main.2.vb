@@ -363,8 +363,8 @@ Partial Module Main
                         Next
 
                         Dim pgname As String = myCtrl.Name
-                        ' Page names only have slashes replaced, and spaces are kept.
-                        pgname = pgname.Replace("/", "_")
+                        ' Slashes and spaces in page names become underscores, as in the entries above.
+                        pgname = pgname.Replace("/", "_").Replace(" ", "_")
                         Dim Addpage As New CodeMemberField("system.Windows.Forms.TabPage", "WithEvents " & pgname)
                         Addpage.Attributes = MemberAttributes.FamilyAndAssembly
                         class1.Members.Add(Addpage)

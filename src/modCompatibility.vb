@@ -23,6 +23,7 @@ Module modCompatibility
             ' With no table name given, Fill names the result table "Table", so callers read it as
             ' Tables(0).
             da.Fill(myDS)
+            cn.Close()
             Return myDS
         Catch ex As Exception
             MsgBox("Error in GetDataSet - " & ex.Message, MsgBoxStyle.Critical, "Application Error")
@@ -44,6 +45,8 @@ Module modCompatibility
                 .CommandText = Sql
                 .ExecuteNonQuery()
             End With
+            cn.Close()
+            cmd.Dispose()
             Return True
 
         Catch ex As Exception
@@ -61,6 +64,7 @@ Module modCompatibility
             ' SchemaType.Source keeps the database's keys and constraints.
             da = New SqlDataAdapter("select * from " & table & " where 1=0", Cn)
             da.FillSchema(myDS, SchemaType.Source, table)
+            Cn.Close()
             Return myDS
         Catch ex As Exception
             MsgBox("Error in GetSchema - " & ex.Message, MsgBoxStyle.Critical, "Application Error")
@@ -89,6 +93,7 @@ Module modCompatibility
             da.Update(myDS.Tables(myDS.Tables(0).TableName))
             ' This also clears pending changes in every other table of myDS.
             myDS.AcceptChanges()
+            Cn.Close()
         Catch ex As Exception
             MsgBox("Error in UpdateTable - " & ex.Message, MsgBoxStyle.Critical, "Application Error")
             Return String.Empty
@@ -124,9 +129,12 @@ Module modCompatibility
             Dim rdr As SqlDataReader
             cn.Open()
             rdr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            ' Closing the reader also closes its connection.
             If rdr.Read() Then
+                rdr.Close()
                 Return True
             Else
+                rdr.Close()
                 Return False
             End If
         Catch ex As Exception
@@ -145,6 +153,8 @@ Module modCompatibility
             Dim i As Object
             cn.Open()
             i = cmd.ExecuteScalar
+            cn.Close()
+            cmd.Dispose()
             Return i
         Catch ex As Exception
             MsgBox("Error in Dlookup - " & ex.Message, MsgBoxStyle.Critical, "Application Error")
@@ -177,7 +187,8 @@ Module modCompatibility
             Dim cmd As SqlCommand = New SqlCommand("select min(" & col & ") from " & tab & " where " & where, cn)
             Dim i As String
             cn.Open()
-            i = CStr(cmd.ExecuteScalar)
+            ' No matching rows or only nulls give String.Empty.
+            i = Convert.ToString(cmd.ExecuteScalar)
             cn.Close()
             cmd.Dispose()
             Return i
@@ -196,6 +207,8 @@ Module modCompatibility
             Dim i As Object
             cn.Open()
             i = cmd.ExecuteScalar
+            cn.Close()
+            cmd.Dispose()
             Return i
         Catch ex As Exception
             MsgBox("Error in Dsum - " & ex.Message, MsgBoxStyle.Critical, "Application Error")

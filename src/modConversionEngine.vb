@@ -77,10 +77,9 @@ Module modConversionEngine
 
     End Sub
     Private Function RemoveTypeDec(ByVal line As String, ByVal type As String) As String
-        ' Drops the first four characters on each pass while type occurs anywhere in the text, so
-        ' it expects type plus one space at the start, as in "Dim ".
-        Do While InStr(line, type, CompareMethod.Text) > 0
-            line = line.Remove(0, 4)
+        ' Drops type and the one space after it while the text starts with them, as in "Dim ".
+        Do While Regex.IsMatch(line, "^\s*" & type & "\s", RegexOptions.IgnoreCase)
+            line = line.TrimStart.Remove(0, 4)
         Loop
         Return line
 
@@ -233,7 +232,7 @@ Module modConversionEngine
                         traceline = traceline.Replace("dbOpenDynaset", "")
                         traceline = traceline.Replace("dbOpenSnapshot", "")
                         traceline = traceline.Replace("dbAppendOnly", "")
-                        traceline = traceline.Replace("dbSQLPassThrough" & ChrW(160), "")
+                        traceline = traceline.Replace("dbSQLPassThrough", "")
                         traceline = traceline.Replace("dbSeeChanges", "")
                         traceline = traceline.Replace("dbDenyWrite", "")
                         traceline = traceline.Replace("dbForwardOnly", "")
@@ -244,9 +243,9 @@ Module modConversionEngine
                         traceline = traceline.Replace("dbConsistent", "")
                         traceline = traceline.Replace("dbReadOnly", "")
                         traceline = traceline.Replace("dbPessimistic", "")
-                        traceline = traceline.Replace("dbOptimistic", "")
                         traceline = traceline.Replace("dbOptimisticValue", "")
                         traceline = traceline.Replace("dbOptimisticBatch", "")
+                        traceline = traceline.Replace("dbOptimistic", "")
                         Endchr = traceline.LastIndexOf(Chr(34))
                         If Endchr > 0 Then
                             Startchr = traceline.LastIndexOf(")")
@@ -374,7 +373,6 @@ Module modConversionEngine
                                 traceline &= "		Dim myDS" & ObjectVariable & " as new Dataset()" & vbCrLf
                                 traceline &= "		Dim myDR" & ObjectVariable & " As DataRow" & vbCrLf
                                 traceline &= "		Dim myDT" & ObjectVariable & " as Datatable" & vbCrLf
-                                traceline &= "		Dim myCom" & ObjectVariable & " As New sqlCommandBuilder(MyAdapter" & ObjectVariable & ")" & vbCrLf
                                 traceline &= "		MyAdapter" & ObjectVariable & _
                                                ".InsertCommand = MyCom" & ObjectVariable & _
                                                ".GetInsertCommand()" & vbCrLf
@@ -411,11 +409,11 @@ Module modConversionEngine
                         End If
                     End If
 
-                    ' And binds tighter than Or, so on the last line of the scan range this branch
-                    ' runs whatever the earlier tests gave. A recordset with no edit, addnew or
-                    ' field use in range still gets read-only code.
-                    If Not readonlyflag AndAlso InStr(EventLine.ToLower, (ObjectVariable & "!").ToLower, _
-                      CompareMethod.Text) > 0 Or incount >= lineno + LineCount Then
+                    ' Unless an edit or addnew was found, this branch runs on field use or on the
+                    ' last line of the scan range. A recordset with no edit, addnew or field use in
+                    ' range still gets read-only code.
+                    If Not readonlyflag AndAlso (InStr(EventLine.ToLower, (ObjectVariable & "!").ToLower, _
+                      CompareMethod.Text) > 0 Or incount >= lineno + LineCount) Then
                         ' "reader" mode only records the mode and thename. The line is left as it
                         ' is, and the Select Case below has no "reader" case, so no closing code
                         ' is written for it.
@@ -593,9 +591,11 @@ Module modConversionEngine
                     If InStr(traceline.ToLower, ObjectVariable.ToLower & ".update", _
                                                                           CompareMethod.Text) > 0 And _
                                                                           InStr(traceline.ToLower, "myadapter" & ObjectVariable.ToLower & ".update", _
-                                                                          CompareMethod.Text) = 0 Then
-                        ' The DAO .Update call itself is dropped, and the closing code takes its
-                        ' place.
+                                                                          CompareMethod.Text) = 0 Or _
+                                                                          InStr(traceline.ToLower, ObjectVariable.ToLower & ".close", CompareMethod.Text) > 0 Or _
+                                                                          InStr(traceline.ToLower, ObjectVariable.ToLower & " = nothing", CompareMethod.Text) > 0 Then
+                        ' The DAO .Update, .Close or "= Nothing" line itself is dropped, and the
+                        ' closing code takes its place.
                         traceline = ""
                     End If
                     Select Case altvalue
@@ -1105,10 +1105,9 @@ checkline:
                 codeline = codeline.Replace("CurrentDb.Execute ", "ExecuteNonQuery (")
                 codeline &= ")"
             End If
-            ' The test needs a space before the name and ignores case. The Replace uses the
-            ' lowercased name and the exact text ".Execute ".
+            ' The test needs a space before the name, and both it and the Replace ignore case.
             If InStr(codeline.ToLower, " " & dbstr & ".Execute ", CompareMethod.Text) > 0 Then
-                codeline = codeline.Replace(dbstr & ".Execute ", "ExecuteNonQuery (")
+                codeline = Replace(codeline, dbstr & ".Execute ", "ExecuteNonQuery (", , , CompareMethod.Text)
                 codeline &= ")"
             End If
 
@@ -1283,7 +1282,7 @@ checkline:
                     ' An even number of quotes before the match, up to ten, means it is outside a
                     ' literal. In x = "Text1" & Text1 only the second occurrence counts.
                     If quotchar = 0 Or quotchar = 2 Or quotchar = 4 Or quotchar = 6 Or quotchar = 8 Or quotchar = 10 Then
-                        Beforechar = Mid(CodeLine.ToLower, DelimArray(i) - 1, 1)
+                        Beforechar = Mid(" " & CodeLine.ToLower, DelimArray(i), 1)
                         Afterchar = Mid(CodeLine.ToLower, DelimArray(i) + Len(refName), 1)
                         ' A match is skipped when "able" appears anywhere between the second
                         ' character and the match, for example after .Enabled.

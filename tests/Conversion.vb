@@ -37,7 +37,8 @@ Friend Class Conversion
         method.Invoke(Window, If(method.GetParameters().Length = 0, Nothing, New Object() {Window, EventArgs.Empty}))
     End Sub
 
-    ''' <summary>Lists and selects the forms and modules, then converts them.</summary>
+    ''' <summary>Lists and selects the forms and modules, then converts them. A message box shown on
+    ''' the way is closed and fails the run.</summary>
     Public Sub Convert(ByVal forms As String(), ByVal modules As String())
         Window.lbForms.Items.AddRange(forms)
         Window.lbModules.Items.AddRange(modules)
@@ -47,8 +48,19 @@ Friend Class Conversion
         For i As Integer = 0 To modules.Length - 1
             Window.lbModules.SetSelected(i, True)
         Next
-        Invoke("Translate_Forms")
-        Invoke("Translate_Modules")
+        Dim shown As New List(Of String)
+        Using watch As New Timer With {.Interval = 300}
+            AddHandler watch.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           shown.Add(box.Text)
+                                           box.Close()
+                                       Next
+                                   End Sub
+            watch.Start()
+            Invoke("Translate_Forms")
+            Invoke("Translate_Modules")
+        End Using
+        Assert.Empty(shown)
     End Sub
 
     Public Function Output(ByVal fileName As String) As String

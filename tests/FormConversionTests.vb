@@ -11,13 +11,19 @@ Public Class FormConversionTests
               <Control Name=""txtName"" ControlType=""109"" Left=""1500"" Top=""150"" Width=""2400"" Height=""300"" SpecialEffect=""2"" />
               <Control Name=""cmdSave"" ControlType=""104"" Left=""1500"" Top=""600"" Width=""1200"" Height=""300"" Caption=""Save"" /></Section>", "
 Option Compare Database
+' Dimensions are in twips
+Dim mDimension As Long
+Dim mAlias As String
 
 Private Sub cmdSave_Click()
     Save_Record
 End Sub
 
 Private Sub Save_Record()
-    txtName = ""saved""
+txtName = ""saved""
+End Sub
+Private Sub Record(ByVal qty As Integer, ByRef price As Double)
+    Beep
 End Sub
 
 Private Sub cmdSave_GotFocus()
@@ -40,8 +46,14 @@ End Sub"))
         Assert.Contains("Me.cmdSave.text = ""Save""", designer)
         Assert.Contains("Me.Text = ""Customer Details""", designer)
         Dim code As String = run.Output("Customers.vb")
+        Assert.Matches("(?m)^\s*' Dimensions are in twips\r?$", code)
+        Assert.Matches("Private mDimension\s+As", code)
+        Assert.Matches("Private mAlias\s+As\s+\[String\]", code)
         Assert.Contains("Private Sub Save_Record", code)
         Assert.Contains("txtName.Text = ""saved""", code)
+        ' Record follows Save_Record with no blank line between them.
+        Assert.Equal(1, Regex.Matches(code, "Sub Record\b").Count)
+        Assert.Contains("Sub Record(ByVal qty As Integer, ByVal price As Double)", code)
         For Each handler As String In {"cmdSave_Click", "cmdSave_GotFocus", "txtName_Change", "txtName_LostFocus"}
             Assert.Contains("Sub " & handler & "(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ", code)
         Next
@@ -50,13 +62,18 @@ End Sub"))
     <Fact>
     Public Sub SecondFormBindsOnlyItsOwnControls()
         Dim run As New Conversion(
-            Conversion.Form("Customers", "RecordSource=""SELECT * FROM Customers""", "<Section Name=""Detail"" Height=""3000"">
+            Conversion.Form("Customers", "RecordSource=""SELECT * FROM Customers WHERE Region = &quot;North&quot;""", "<Section Name=""Detail"" Height=""3000"">
               <Control Name=""txtCity"" ControlType=""109"" Top=""100"" Width=""900"" Height=""300"" ControlSource=""City"" SpecialEffect=""2"" />
               <Control Name=""txtTotal"" ControlType=""109"" Top=""500"" Width=""900"" Height=""300"" ControlSource=""=[txtCity]"" SpecialEffect=""2"" />
               <Control Name=""cboRegion"" ControlType=""111"" Top=""900"" Width=""900"" Height=""300"" RowSource=""SELECT Region FROM Regions"" /></Section>"),
             Conversion.Form("Suppliers", "RecordSource=""SELECT * FROM Suppliers""", "<Section Name=""Detail"" Height=""3000"">
-              <Control Name=""txtSupplier"" ControlType=""109"" Top=""100"" Width=""900"" Height=""300"" ControlSource=""Supplier"" SpecialEffect=""2"" /></Section>"))
+              <Control Name=""txtSupplier"" ControlType=""109"" Top=""100"" Width=""900"" Height=""300"" ControlSource=""Supplier"" SpecialEffect=""2"" /></Section>", "
+Private Sub txtSupplier_Change()
+    Beep
+End Sub"))
         run.Convert({"Customers", "Suppliers"}, {})
+
+        Assert.Contains("new SQLDataAdapter(""SELECT * FROM Customers WHERE Region = """"North"""""",MyBmbConn)", run.Output("Customers.vb"))
 
         Dim code As String = run.Output("Suppliers.vb")
         Assert.Contains("txtSupplier.DataBindings.Add(""Text"", MYBmbDS.Tables(0),""Supplier"")", code)
@@ -73,7 +90,7 @@ End Sub"))
               <Control Name=""grpColour"" ControlType=""107"" Left=""1500"" Top=""300"" Width=""3000"" Height=""1200"">
                 <Control Name=""opt Red"" ControlType=""105"" Left=""2100"" Top=""600"" Width=""900"" Height=""300"" /></Control>
               <Control Name=""tabMain"" ControlType=""123"" Left=""1500"" Top=""1500"" Width=""6000"" Height=""3000"">
-                <Control Name=""pgFirst"" ControlType=""124"" Left=""1500"" Top=""1500"" Width=""6000"" Height=""3000"">
+                <Control Name=""pg First"" ControlType=""124"" Left=""1500"" Top=""1500"" Width=""6000"" Height=""3000"">
                   <Control Name=""lblPage"" ControlType=""100""" & onPage & "
                   <Control Name=""optPage"" ControlType=""105""" & onPage & "
                   <Control Name=""chkPage"" ControlType=""106""" & onPage & "
@@ -85,8 +102,9 @@ End Sub"))
         Assert.Contains("grpColour.controls.add(Me.opt_Red)", designer)
         Assert.Contains("Me.opt_Red.left = 40", designer)
         Assert.Contains("Me.opt_Red.top = 20", designer)
+        Assert.Contains("Friend WithEvents pg_First As", designer)
         For Each name As String In {"lblPage", "optPage", "chkPage", "tglPage"}
-            Assert.Contains("pgFirst.controls.add(Me." & name & ")", designer)
+            Assert.Contains("pg_First.controls.add(Me." & name & ")", designer)
             Assert.Contains("Me." & name & ".left = 50R", designer)
             Assert.DoesNotContain("Me." & name & ".left = 150R", designer)
         Next
@@ -119,8 +137,13 @@ End Sub"),
     <Fact>
     Public Sub ContinuousFormStylesTheGridFieldItDeclares()
         Dim run As New Conversion(Conversion.Form("Orders", "DefaultView=""1"" RecordSource=""SELECT * FROM Orders""",
-            Header & "<Section Name=""Detail"" Height=""400""><Control Name=""txtOrderNo"" ControlType=""109"" Width=""1200"" Height=""300"" ControlSource=""OrderNo"" SpecialEffect=""2"" /></Section>"))
-        run.Convert({"Orders"}, {})
+            Header & "<Section Name=""Detail"" Height=""400""><Control Name=""txtOrderNo"" ControlType=""109"" Width=""1200"" Height=""300"" ControlSource=""OrderNo"" SpecialEffect=""2"" /></Section>"),
+            Conversion.Form("Notes", "DefaultView=""1"" RecordSource=""SELECT * FROM Notes""",
+            "<Section Name=""Detail"" Height=""400""><Control Name=""lblNote"" ControlType=""100"" Width=""1200"" Height=""300"" Caption=""Note"" /></Section>"))
+        run.Convert({"Orders", "Notes"}, {})
+
+        ' A grid with no columns is still finished.
+        Assert.Contains("CType(Me.MyGrid, System.ComponentModel.ISupportInitialize).EndInit()", run.Output("Notes.Designer.vb"))
 
         Assert.Contains("Friend DGtableStyle As DataGridTableStyle", run.Output("Orders.Designer.vb"))
         Dim code As String = run.Output("Orders.vb")

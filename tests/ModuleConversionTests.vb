@@ -11,6 +11,7 @@ Global Const APP_NAME As String = ""Shop""
 Dim mCount As Integer
 Dim lastName As String
 Dim castList As Variant
+Dim lastVisit
 Dim basket As Integer, lastOrder As Variant
 Global gDatabase As String
 Global gAlias As Variant
@@ -24,8 +25,14 @@ Public Sub CountUp()
     mCount = mCount + 1
 End Sub
 
+' Sets the count
+Public Sub Count(ByVal n As Long, Optional ByRef total As Double)
+    mCount = n
+End Sub
 Private Sub Reset()
-    mCount = 0
+    Dim myDb As Database
+    Set myDb = CurrentDb
+    myDb.Execute ""DELETE FROM Orders""
 End Sub
 
 Public Function Greeting(who As String) As String
@@ -39,6 +46,7 @@ End Function"))
         ' Names holding "as" keep it: only the word As splits a declaration.
         Assert.Matches("Private lastName\s+As\s+String", code)
         Assert.Matches("Private castList\s+As\s+Variant", code)
+        Assert.Matches("Private lastVisit\s+As\s+Variant", code)
         Assert.Matches("Private basket\s+As\s+Integer", code)
         Assert.Matches("Private\s+lastOrder\s+As\s+Variant", code)
         Assert.Matches("Friend\s+gDatabase\s+As\s+String", code)
@@ -49,6 +57,10 @@ End Function"))
         Assert.Matches("Friend Overridable Sub CountUp\s", code)
         Assert.Contains("mCount = mCount + 1", code)
         Assert.Matches("Private Sub Reset\s", code)
+        Assert.Contains("Sub Count(ByVal n As Long, ByVal total As Double)", code)
+        ' Reset follows Count with no blank line between them.
+        Assert.Equal(1, Regex.Matches(code, "Sub Reset\b").Count)
+        Assert.Contains("ExecuteNonQuery (""DELETE FROM Orders"")", code)
         Assert.Contains("Function Greeting(ByVal who As String)", code)
     End Sub
 

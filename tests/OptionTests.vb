@@ -12,7 +12,15 @@ Public Function CountCustomers() As Long
     Set rs = CurrentDb.OpenRecordset(""SELECT COUNT(*) AS Total FROM Customers"")
     CountCustomers = rs!Total
     rs.Close
-End Function"
+End Function
+
+Public Sub AddCustomer()
+    Dim rs As Recordset
+    Set rs = CurrentDb.OpenRecordset(""Customers"")
+    rs.AddNew
+    rs!CustName = ""New""
+    rs.Update
+End Sub"
 
     ''' <summary>The window as the program starts it, with one click on each handler named.</summary>
     Private Shared Function Loaded(ByVal database As String, ByVal ParamArray clicks As String()) As Conversion
@@ -63,6 +71,9 @@ End Function"
         run.Convert({}, {"modData"})
         Dim code As String = run.Output("modData.vb")
         Assert.Contains("New SqlDataAdapter(""SELECT COUNT(*) AS Total FROM Customers"",myConnrs)", code)
+        ' rs.Close gives the read-only closing code.
+        Assert.Contains("myConnrs.Close", code.Substring(0, code.IndexOf("AddCustomer")))
+        Assert.Equal(1, Regex.Matches(code.Substring(code.IndexOf("AddCustomer")), "Dim myComrs ").Count)
         Assert.DoesNotContain("GetDataSet", code)
     End Sub
 

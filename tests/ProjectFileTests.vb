@@ -12,9 +12,11 @@ Public Class ProjectFileTests
         For Each support As String In {"modCompatibility.vb", "App.config"}
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, support), run.Folder & support, True)
         Next
-        Evolution.Main.GenerateProjectFiles(New ArrayList({"Customers"}), New ArrayList({"modUtils"}), run.Folder, "Shop")
+        Assert.True(Evolution.Main.GenerateProjectFiles(New ArrayList({"Customers"}), New ArrayList({"modUtils"}), run.Folder, "Shop"))
 
         Dim project As String = run.Output("shop.vbproj")
+        Assert.Contains("AssemblyName = ""shop""", project)
+        Assert.Contains("RootNamespace = ""shop""", project)
         For Each written As String In {"Customers.vb", "Customers.Designer.vb", "modUtils.vb", "modCompatibility.vb"}
             Assert.True(File.Exists(run.Folder & written), written)
             Assert.Contains("RelPath = """ & written & """", project)

@@ -74,6 +74,11 @@ Namespace Microsoft.Office.Interop.Access
             _modules.Clear()
         End Sub
 
+        ''' <summary>No process stands behind the stand-in, so quitting closes its database.</summary>
+        Public Sub Quit()
+            CloseCurrentDatabase()
+        End Sub
+
         ''' <summary>Nothing when no database is open.</summary>
         Public Function CurrentDb() As DAO.Database
             If _database Is Nothing Then Return Nothing

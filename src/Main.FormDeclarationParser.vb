@@ -26,7 +26,7 @@ Partial Module Main
         Dim intcount As Integer
         Dim k As Integer
         Dim j As Integer
-        Dim dummy As System.Array
+        Dim strStore As System.Array
         Dim stritems As System.Array
 
         codeCU = New CodeDom.CodeCompileUnit
@@ -71,11 +71,11 @@ Partial Module Main
                                 If (InStr(strLine, "Option", CompareMethod.Text) = 0) Then
                                     ' "Dim x As Variant" splits into "Dim x " and "Variant". With
                                     ' no "As ", the whole line is the name part.
-                                    dummy = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
-                                    j = dummy.GetUpperBound(0)
+                                    strStore = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
+                                    j = strStore.GetUpperBound(0)
                                     If j > 0 Then
-                                        strRemainder = CStr(dummy(0))
-                                        strDeclaration = CStr(dummy(1))
+                                        strRemainder = CStr(strStore(0))
+                                        strDeclaration = CStr(strStore(1))
                                     Else
                                         strRemainder = strLine
                                     End If
@@ -91,12 +91,12 @@ Partial Module Main
                                     codeProject.Members.Add(cmfDim1)
                                 End If
                             Else
-                                dummy = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
-                                j = dummy.GetUpperBound(0)
+                                strStore = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
+                                j = strStore.GetUpperBound(0)
                                 ' A line with no "As " separator adds no field here.
                                 If j > 0 Then
-                                    strRemainder = CStr(dummy(0))
-                                    strDeclaration = CStr(dummy(1))
+                                    strRemainder = CStr(strStore(0))
+                                    strDeclaration = CStr(strStore(1))
                                     While Regex.IsMatch(strRemainder, "^\s*Dim\s", RegexOptions.IgnoreCase)
                                         strRemainder = strRemainder.TrimStart.Remove(0, 4)
                                     End While
@@ -118,11 +118,11 @@ Partial Module Main
                                 If ((Not Regex.IsMatch(strLine, "\bAs\b", RegexOptions.IgnoreCase)) Or _
                                     (InStr(strLine, "Variant", CompareMethod.Text) > 0)) Then
                                     If (InStr(strLine, "Option", CompareMethod.Text) = 0) Then
-                                        dummy = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
-                                        j = dummy.GetUpperBound(0)
+                                        strStore = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
+                                        j = strStore.GetUpperBound(0)
                                         If j > 0 Then
-                                            strRemainder = CStr(dummy(0))
-                                            strDeclaration = CStr(dummy(1))
+                                            strRemainder = CStr(strStore(0))
+                                            strDeclaration = CStr(strStore(1))
                                         Else
                                             strRemainder = strLine
                                         End If
@@ -134,11 +134,11 @@ Partial Module Main
                                         codeProject.Members.Add(cmfDimAs1)
                                     End If
                                 Else
-                                    dummy = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
-                                    j = dummy.GetUpperBound(0)
+                                    strStore = Regex.Split(strLine, "\bAs ", RegexOptions.IgnoreCase)
+                                    j = strStore.GetUpperBound(0)
                                     If j > 0 Then
-                                        strRemainder = CStr(dummy(0))
-                                        strDeclaration = CStr(dummy(1))
+                                        strRemainder = CStr(strStore(0))
+                                        strDeclaration = CStr(strStore(1))
                                         While Regex.IsMatch(strRemainder, "^\s*Dim\s", RegexOptions.IgnoreCase)
                                             strRemainder = strRemainder.TrimStart.Remove(0, 4)
                                         End While

@@ -278,24 +278,24 @@ BypassReturnTypes:
                             MsgBox("Error Adding MyMember.Attributes in CodeFormProcParser " & ex.Message)
                         End Try
 
-                        Dim Tmod As Array
+                        Dim myArray As Array
 
-                        Dim OPTparam As Array
+                        Dim myItem As Array
                         If StartFlag Then
                             'BEGIN ADDING CONTROL COLOURS
-                            Tmod = ColorArray.ToArray
+                            myArray = ColorArray.ToArray
                             Try
-                                For NumberofRows = 0 To Tmod.GetUpperBound(0)
-                                    MyLine = Tmod(NumberofRows)
+                                For NumberofRows = 0 To myArray.GetUpperBound(0)
+                                    MyLine = myArray(NumberofRows)
                                     ' Colour entries are "control,flag,value". "F" sets ForeColor
                                     ' and any other flag sets BackColor, and the value is read as
                                     ' an OLE colour.
-                                    OPTparam = MyLine.Split(",")
-                                    StrProName = OPTparam(0)
-                                    If OPTparam(1) = "F" Then
-                                        M_Method.Statements.Add(New CodeAssignStatement(New CodeFieldReferenceExpression(New CodeThisReferenceExpression, StrProName & ".ForeColor"), New CodeSnippetExpression("System.Drawing.ColorTranslator.FromOle(" & OPTparam(2) & ")")))
+                                    myItem = MyLine.Split(",")
+                                    StrProName = myItem(0)
+                                    If myItem(1) = "F" Then
+                                        M_Method.Statements.Add(New CodeAssignStatement(New CodeFieldReferenceExpression(New CodeThisReferenceExpression, StrProName & ".ForeColor"), New CodeSnippetExpression("System.Drawing.ColorTranslator.FromOle(" & myItem(2) & ")")))
                                     Else
-                                        M_Method.Statements.Add(New CodeAssignStatement(New CodeFieldReferenceExpression(New CodeThisReferenceExpression, StrProName & ".BackColor"), New CodeSnippetExpression("System.Drawing.ColorTranslator.FromOle(" & OPTparam(2) & ")")))
+                                        M_Method.Statements.Add(New CodeAssignStatement(New CodeFieldReferenceExpression(New CodeThisReferenceExpression, StrProName & ".BackColor"), New CodeSnippetExpression("System.Drawing.ColorTranslator.FromOle(" & myItem(2) & ")")))
                                     End If
                                 Next
                             Catch ex As Exception
@@ -309,7 +309,7 @@ BypassReturnTypes:
                                 ' formtype 1 gets DataGrid bindings, and formtype 0 gets
                                 ' BindingManagerBase setup further down.
                                 If formtype = 1 Then
-                                    AddDataGridDataBindings(myAccessApp, StrProName, MyLine, NumberofRows, M_Method, Tmod, OPTparam)
+                                    AddDataGridDataBindings(myAccessApp, StrProName, MyLine, NumberofRows, M_Method, myArray, myItem)
                                 End If
 
                             Catch ex As Exception
@@ -322,14 +322,14 @@ BypassReturnTypes:
                                 If Not IsNothing(TBoxControlSource) Then
                                     If TBoxControlSource.Count > 0 Then
                                         M_Method.Statements.Add(New CodeSnippetExpression("'Start of Control Source Expressions"))
-                                        Tmod = TBoxControlSource.ToArray
-                                        For NumberofRows = 0 To Tmod.GetUpperBound(0)
-                                            MyLine = Tmod(NumberofRows)
+                                        myArray = TBoxControlSource.ToArray
+                                        For NumberofRows = 0 To myArray.GetUpperBound(0)
+                                            MyLine = myArray(NumberofRows)
                                             ' Control source entries use "~" to split the control
                                             ' name from the expression assigned to its Text.
-                                            OPTparam = MyLine.Split("~")
-                                            StrProName = OPTparam(0)
-                                            M_Method.Statements.Add(New CodeAssignStatement(New CodeFieldReferenceExpression(New CodeThisReferenceExpression, StrProName & ".Text"), New CodeSnippetExpression(OPTparam(1))))
+                                            myItem = MyLine.Split("~")
+                                            StrProName = myItem(0)
+                                            M_Method.Statements.Add(New CodeAssignStatement(New CodeFieldReferenceExpression(New CodeThisReferenceExpression, StrProName & ".Text"), New CodeSnippetExpression(myItem(1))))
                                         Next
                                     End If
                                 End If
@@ -346,11 +346,11 @@ BypassReturnTypes:
                                 ' AndAlso runs the Count test only when CtrlBinding is not Nothing.
                                 If Not IsNothing(CtrlBinding) _
                                         AndAlso formtype = 0 AndAlso CtrlBinding.Count > 0 Then
-                                    AddBindingManagerBase(myAccessApp, StrProName, MyLine, NumberofRows, M_Method, Tmod, OPTparam)
+                                    AddBindingManagerBase(myAccessApp, StrProName, MyLine, NumberofRows, M_Method, myArray, myItem)
                                 End If
                                 If Not IsNothing(ComboRowsource) Then
                                     If ComboRowsource.Count > 0 Then
-                                        GetControlRowSourcesFromComboRowSource(StrProName, MyLine, NumberofRows, M_Method, Tmod, OPTparam)
+                                        GetControlRowSourcesFromComboRowSource(StrProName, MyLine, NumberofRows, M_Method, myArray, myItem)
                                     End If
                                 End If
                             Catch ex As Exception
@@ -438,30 +438,30 @@ BypassReturnTypes:
             If InStr("," & TableList & ",", ",Form_Open,") = 0 Then
                 ' With no Form_Open procedure in the module, a Load handler is built only to hold
                 ' the colour, grid, control source and binding setup.
-                Dim LoadTmod, LoadOPTparam As Array
+                Dim LoadArray, LoadItem As Array
                 Dim M_LoadEvent As New CodeDom.CodeMemberMethod
 
                 M_LoadEvent.Name = frmName.Replace(" ", "_") & "_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load"
                 M_LoadEvent.Attributes = CodeDom.MemberAttributes.Private
 
-                AddColorModifiers(StrProName, MyLine, NumberofRows, M_LoadEvent, LoadTmod, LoadOPTparam)
+                AddColorModifiers(StrProName, MyLine, NumberofRows, M_LoadEvent, LoadArray, LoadItem)
 
                 If formtype = 1 Then
-                    AddDataGridDataBindings(myAccessApp, StrProName, MyLine, NumberofRows, M_LoadEvent, LoadTmod, LoadOPTparam)
+                    AddDataGridDataBindings(myAccessApp, StrProName, MyLine, NumberofRows, M_LoadEvent, LoadArray, LoadItem)
                 End If
 
                 If TBoxControlSource.Count > 0 Then
-                    GetControlControlSourcesFromTBoxControlSource(StrProName, MyLine, NumberofRows, M_LoadEvent, LoadTmod, LoadOPTparam)
+                    GetControlControlSourcesFromTBoxControlSource(StrProName, MyLine, NumberofRows, M_LoadEvent, LoadArray, LoadItem)
 
                 End If
 
                 If Not IsNothing(CtrlBinding) _
                     AndAlso formtype = 0 AndAlso CtrlBinding.Count > 0 Then
-                    AddBindingManagerBase(myAccessApp, StrProName, MyLine, NumberofRows, M_LoadEvent, LoadTmod, LoadOPTparam)
+                    AddBindingManagerBase(myAccessApp, StrProName, MyLine, NumberofRows, M_LoadEvent, LoadArray, LoadItem)
                 End If
                 If Not IsNothing(ComboRowsource) Then
                     If ComboRowsource.Count > 0 Then
-                        GetControlRowSourcesFromComboRowSource(StrProName, MyLine, NumberofRows, M_LoadEvent, LoadTmod, LoadOPTparam)
+                        GetControlRowSourcesFromComboRowSource(StrProName, MyLine, NumberofRows, M_LoadEvent, LoadArray, LoadItem)
                     End If
                 End If
 

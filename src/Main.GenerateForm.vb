@@ -14,13 +14,13 @@ Partial Module Main
     ''' &amp; ".Designer.tmp", then hands it to CodeFormDeclarationParser and CodeCleanup. Every
     ''' property is read through myAccessApp.Forms(fname), so the form must be open there. The steps
     ''' run in a fixed order: tab controls and pages first, then option groups, then all other
-    ''' controls. This order fills arrbutton and ctrlgroupList before any control looks itself up in
+    ''' controls. This order fills tabPageControls and ctrlgroupList before any control looks itself up in
     ''' them. A failing step shows a message box and the run goes on.
     ''' </summary>
     Public Sub GenerateForm(ByVal fname As String, ByVal myAccessApp As Access.Application, ByVal ftbConvert As Boolean, ByVal txtpath As String)
         'Use the CodeDom compileunit object to create the file, this object
         'can contain multiple namespaces, a namespace can contain multiple classes 
-        Dim arrbutton As New ArrayList
+        Dim tabPageControls As New ArrayList
         Dim ctrlgroupList As New ArrayList
         Try
             ' ColorArray, CtrlList and the binding lists start empty for each form.
@@ -40,7 +40,7 @@ Partial Module Main
             Dim tabcreated As Boolean
             Dim tabgrptrue As Boolean
             Dim footerCtrl As Boolean
-            Dim tColorArray As Array
+            Dim containedCtrls As Array
             Dim subCtrl As Access.Control
             Dim sectCtrl As Access.Control
             Dim DetailCtrl As Access.Control
@@ -346,7 +346,7 @@ Partial Module Main
 
                 Try
                     If myCtrl.controltype = "124" Then
-                        ' The later lookups in arrbutton are gated on tabPageCount > 0.
+                        ' The later lookups in tabPageControls are gated on tabPageCount > 0.
                         tabPageCount += 1
                         ' lngTheight and lngTleft hold the page offset in pixels and are
                         ' subtracted later to turn form coordinates into page-relative ones. Each
@@ -358,7 +358,7 @@ Partial Module Main
                         For Each subCtrl In myCtrl.Controls
                             ' Each entry is "TabPageName,ChildName". Later lookups compare element
                             ' 1 with the Access control name as it stands.
-                            arrbutton.Add(myCtrl.Name.Replace(" ", "_") & "," & subCtrl.Name)
+                            tabPageControls.Add(myCtrl.Name.Replace(" ", "_") & "," & subCtrl.Name)
                             cmbCount += 1
                         Next
 
@@ -449,11 +449,11 @@ Partial Module Main
 
                         ' A group on a tab page is added to that page and positioned relative to
                         ' it. Otherwise the group goes straight on the form.
-                        If tabPageCount > 0 AndAlso InTabPage(myCtrl.Name, arrbutton) = True Then
+                        If tabPageCount > 0 AndAlso InTabPage(myCtrl.Name, tabPageControls) = True Then
                             tabcreated = True
-                            tColorArray = arrbutton.ToArray
-                            For j = 0 To tColorArray.GetUpperBound(0)
-                                explodedString = tColorArray(j)
+                            containedCtrls = tabPageControls.ToArray
+                            For j = 0 To containedCtrls.GetUpperBound(0)
+                                explodedString = containedCtrls(j)
                                 arrSplit = explodedString.Split(","c)
                                 If arrSplit(1) = myCtrl.Name Then
                                     method1.Statements.Add(New CodeAssignStatement( _
@@ -637,13 +637,13 @@ Fondit:
                         class1.Members.Add(AddLabel)
 
                         'Whats the source and the destination.
-                        tColorArray = ctrlgroupList.ToArray
+                        containedCtrls = ctrlgroupList.ToArray
                         tabgrptrue = False
                         ' A control listed as an option-group child is created inside that group.
                         ' tabgrptrue then tells the position code below to use the stored
                         ' group-relative offsets instead of form coordinates.
-                        For i = 0 To tColorArray.GetUpperBound(0)
-                            explodedString = tColorArray(i)
+                        For i = 0 To containedCtrls.GetUpperBound(0)
+                            explodedString = containedCtrls(i)
                             arrSplit = explodedString.Split(","c)
                             If arrSplit(1) = ctrl.Name Then
                                 'Add  control
@@ -663,11 +663,11 @@ Fondit:
                         Next
                         If tabgrptrue = False Then ' is not in a tab control or group box so Add to form
                             'add control
-                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, arrbutton) = True Then
+                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, tabPageControls) = True Then
                                 tabcreated = True
-                                tColorArray = arrbutton.ToArray
-                                For i = 0 To tColorArray.GetUpperBound(0)
-                                    explodedString = tColorArray(i)
+                                containedCtrls = tabPageControls.ToArray
+                                For i = 0 To containedCtrls.GetUpperBound(0)
+                                    explodedString = containedCtrls(i)
                                     arrSplit = explodedString.Split(","c)
                                     If arrSplit(1) = ctrl.Name Then
                                         method1.Statements.Add(New CodeAssignStatement( _
@@ -786,10 +786,10 @@ Fondit:
                         class1.Members.Add(AddBtn)
 
                         'Whats the source and the destination.
-                        tColorArray = ctrlgroupList.ToArray
+                        containedCtrls = ctrlgroupList.ToArray
                         tabgrptrue = False
-                        For i = 0 To tColorArray.GetUpperBound(0)
-                            explodedString = tColorArray(i)
+                        For i = 0 To containedCtrls.GetUpperBound(0)
+                            explodedString = containedCtrls(i)
                             arrSplit = explodedString.Split(","c)
                             If arrSplit(1) = ctrl.Name Then
                                 'Add  control
@@ -807,11 +807,11 @@ Fondit:
                         Next
                         If tabgrptrue = False Then ' is not in a tab control or group box so Add to form
                             'add control
-                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, arrbutton) = True Then
+                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, tabPageControls) = True Then
                                 tabcreated = True
-                                tColorArray = arrbutton.ToArray
-                                For i = 0 To tColorArray.GetUpperBound(0)
-                                    explodedString = tColorArray(i)
+                                containedCtrls = tabPageControls.ToArray
+                                For i = 0 To containedCtrls.GetUpperBound(0)
+                                    explodedString = containedCtrls(i)
                                     arrSplit = explodedString.Split(","c)
                                     If arrSplit(1) = ctrl.Name Then
                                         method1.Statements.Add(New CodeAssignStatement( _
@@ -902,10 +902,10 @@ Fondit:
                         class1.Members.Add(AddRadio)
 
                         'Whats the source and the destination.
-                        tColorArray = ctrlgroupList.ToArray
+                        containedCtrls = ctrlgroupList.ToArray
                         tabgrptrue = False
-                        For i = 0 To tColorArray.GetUpperBound(0)
-                            explodedString = tColorArray(i)
+                        For i = 0 To containedCtrls.GetUpperBound(0)
+                            explodedString = containedCtrls(i)
                             arrSplit = explodedString.Split(","c)
                             If arrSplit(1) = ctrl.Name Then
                                 'Add  control
@@ -923,11 +923,11 @@ Fondit:
                         Next
                         If tabgrptrue = False Then ' is not in a tab control or group box so Add to form
                             'add control
-                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, arrbutton) = True Then
+                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, tabPageControls) = True Then
                                 tabcreated = True
-                                tColorArray = arrbutton.ToArray
-                                For i = 0 To tColorArray.GetUpperBound(0)
-                                    explodedString = tColorArray(i)
+                                containedCtrls = tabPageControls.ToArray
+                                For i = 0 To containedCtrls.GetUpperBound(0)
+                                    explodedString = containedCtrls(i)
                                     arrSplit = explodedString.Split(","c)
                                     If arrSplit(1) = ctrl.Name Then
                                         method1.Statements.Add(New CodeAssignStatement( _
@@ -1013,10 +1013,10 @@ Fondit:
                         class1.Members.Add(AddCheck)
 
                         'Whats the source and the destination.
-                        tColorArray = ctrlgroupList.ToArray
+                        containedCtrls = ctrlgroupList.ToArray
                         tabgrptrue = False
-                        For i = 0 To tColorArray.GetUpperBound(0)
-                            explodedString = tColorArray(i)
+                        For i = 0 To containedCtrls.GetUpperBound(0)
+                            explodedString = containedCtrls(i)
                             arrSplit = explodedString.Split(","c)
                             If arrSplit(1) = ctrl.Name Then
                                 'Add  control
@@ -1034,11 +1034,11 @@ Fondit:
                         Next
                         If tabgrptrue = False Then ' is not in a tab control or group box so Add to form
                             'add control
-                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, arrbutton) = True Then
+                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, tabPageControls) = True Then
                                 tabcreated = True
-                                tColorArray = arrbutton.ToArray
-                                For i = 0 To tColorArray.GetUpperBound(0)
-                                    explodedString = tColorArray(i)
+                                containedCtrls = tabPageControls.ToArray
+                                For i = 0 To containedCtrls.GetUpperBound(0)
+                                    explodedString = containedCtrls(i)
                                     arrSplit = explodedString.Split(","c)
                                     If arrSplit(1) = ctrl.Name Then
                                         method1.Statements.Add(New CodeAssignStatement( _
@@ -1163,11 +1163,11 @@ Fondit:
 
                             ' This uses And rather than AndAlso, so InTabPage runs even when no
                             ' tab page exists.
-                            If tabPageCount > 0 And InTabPage(ctrl.Name, arrbutton) = True Then
+                            If tabPageCount > 0 And InTabPage(ctrl.Name, tabPageControls) = True Then
                                 tabcreated = True
-                                tColorArray = arrbutton.ToArray
-                                For i = 0 To tColorArray.GetUpperBound(0)
-                                    explodedString = tColorArray(i)
+                                containedCtrls = tabPageControls.ToArray
+                                For i = 0 To containedCtrls.GetUpperBound(0)
+                                    explodedString = containedCtrls(i)
                                     arrSplit = explodedString.Split(","c)
                                     If arrSplit(1) = ctrl.Name Then
                                         'Add  control
@@ -1196,11 +1196,11 @@ Fondit:
                             class1.Members.Add(AddTextb)
 
                             'Whats the source and the destination.
-                            If tabPageCount > 0 And InTabPage(ctrl.Name, arrbutton) = True Then
+                            If tabPageCount > 0 And InTabPage(ctrl.Name, tabPageControls) = True Then
                                 tabcreated = True
-                                tColorArray = arrbutton.ToArray
-                                For i = 0 To tColorArray.GetUpperBound(0)
-                                    explodedString = tColorArray(i)
+                                containedCtrls = tabPageControls.ToArray
+                                For i = 0 To containedCtrls.GetUpperBound(0)
+                                    explodedString = containedCtrls(i)
                                     arrSplit = explodedString.Split(","c)
                                     If arrSplit(1) = ctrl.Name Then
                                         'Add  control
@@ -1365,11 +1365,11 @@ Fondit:
                         AddListBox.Attributes = MemberAttributes.FamilyAndAssembly
                         class1.Members.Add(AddListBox)
                         'Whats the source and the destination.
-                        If tabPageCount > 0 And InTabPage(ctrl.Name, arrbutton) = True Then
+                        If tabPageCount > 0 And InTabPage(ctrl.Name, tabPageControls) = True Then
                             tabcreated = True
-                            tColorArray = arrbutton.ToArray
-                            For i = 0 To tColorArray.GetUpperBound(0)
-                                explodedString = tColorArray(i)
+                            containedCtrls = tabPageControls.ToArray
+                            For i = 0 To containedCtrls.GetUpperBound(0)
+                                explodedString = containedCtrls(i)
                                 arrSplit = explodedString.Split(","c)
                                 If arrSplit(1) = ctrl.Name Then
                                     'Add  control
@@ -1479,11 +1479,11 @@ Fondit:
                         AddCmbBox.Attributes = MemberAttributes.FamilyAndAssembly
                         class1.Members.Add(AddCmbBox)
                         'Whats the source and the destination.
-                        If tabPageCount > 0 And InTabPage(ctrl.Name, arrbutton) = True Then
+                        If tabPageCount > 0 And InTabPage(ctrl.Name, tabPageControls) = True Then
                             tabcreated = True
-                            tColorArray = arrbutton.ToArray
-                            For i = 0 To tColorArray.GetUpperBound(0)
-                                explodedString = tColorArray(i)
+                            containedCtrls = tabPageControls.ToArray
+                            For i = 0 To containedCtrls.GetUpperBound(0)
+                                explodedString = containedCtrls(i)
                                 arrSplit = explodedString.Split(","c)
                                 If arrSplit(1) = ctrl.Name Then
                                     'Add  control
@@ -1659,10 +1659,10 @@ Fondit:
                         class1.Members.Add(AddToggle)
 
                         'Whats the source and the destination.
-                        tColorArray = ctrlgroupList.ToArray
+                        containedCtrls = ctrlgroupList.ToArray
                         tabgrptrue = False
-                        For i = 0 To tColorArray.GetUpperBound(0)
-                            explodedString = tColorArray(i)
+                        For i = 0 To containedCtrls.GetUpperBound(0)
+                            explodedString = containedCtrls(i)
                             arrSplit = explodedString.Split(","c)
                             If arrSplit(1) = ctrl.Name Then
                                 'Add  control
@@ -1680,11 +1680,11 @@ Fondit:
                         Next
                         If tabgrptrue = False Then ' is not in a tab control or group box so Add to form
                             'add control
-                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, arrbutton) = True Then
+                            If tabPageCount > 0 AndAlso InTabPage(ctrl.Name, tabPageControls) = True Then
                                 tabcreated = True
-                                tColorArray = arrbutton.ToArray
-                                For i = 0 To tColorArray.GetUpperBound(0)
-                                    explodedString = tColorArray(i)
+                                containedCtrls = tabPageControls.ToArray
+                                For i = 0 To containedCtrls.GetUpperBound(0)
+                                    explodedString = containedCtrls(i)
                                     arrSplit = explodedString.Split(","c)
                                     If arrSplit(1) = ctrl.Name Then
                                         method1.Statements.Add(New CodeAssignStatement( _

@@ -170,7 +170,7 @@ Public Class frmMain
         Try
 
 #Region " Variable Decs "
-            Dim outa As String
+            Dim dbFileName As String
             Dim intNoOfForms As Integer
             Dim AccessApp As Access.Application
             Dim db As DAO.Database
@@ -178,7 +178,7 @@ Public Class frmMain
 #End Region
 
             'Initialize Variables
-            outa = String.Empty
+            dbFileName = String.Empty
             lbForms.Items.Clear()
             lbModules.Items.Clear()
             prgMain.Value = 0
@@ -206,15 +206,15 @@ Public Class frmMain
             End Try
 
 
-            outa = dlgFind.FileName()
+            dbFileName = dlgFind.FileName()
             ' Output goes to a "Converted Files" folder beside the database. For example,
             ' C:\Data\Shop.mdb gives C:\Data\Converted Files\. The trailing backslash is kept
             ' because file names are appended directly to txtPath.Text.
-            If Not Directory.Exists(System.IO.Path.GetDirectoryName(outa) + "\Converted Files\") Then
-                Directory.CreateDirectory(System.IO.Path.GetDirectoryName(outa) + "\Converted Files\")
+            If Not Directory.Exists(System.IO.Path.GetDirectoryName(dbFileName) + "\Converted Files\") Then
+                Directory.CreateDirectory(System.IO.Path.GetDirectoryName(dbFileName) + "\Converted Files\")
             End If
 
-            txtPath.Text = System.IO.Path.GetDirectoryName(outa) + "\Converted Files\"
+            txtPath.Text = System.IO.Path.GetDirectoryName(dbFileName) + "\Converted Files\"
             bOutPath.Enabled = True
             db = AccessApp.CurrentDb()
             ' Rows of this msysobjects type fill the forms list, and the query below uses another
@@ -331,12 +331,12 @@ MsgBoxStyle.Critical, "Welbezo MS Access Converter")
             Dim selForms As New ArrayList
             Dim selModules As New ArrayList
             Dim i As Integer
-            Dim stringOP As String
+            Dim projectName As String
 
-            stringOP = dlgFind.FileName
+            projectName = dlgFind.FileName
             ' The project name is the file name without its folder and ".mdb". For example,
             ' C:\Data\Shop.mdb and /data/Shop.mdb both give "Shop".
-            stringOP = stringOP.Substring(stringOP.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1).Replace(".mdb", "")
+            projectName = projectName.Substring(projectName.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1).Replace(".mdb", "")
             ' add selected forms to array for translation
 
             For i = 0 To lbForms.SelectedItems.Count - 1
@@ -387,7 +387,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
 
             ' Project files are written after all items and the support files, so they can list
             ' every selected form and module, and modCompatibility.vb.
-            Main.GenerateProjectFiles(selForms, selModules, txtPath.Text, stringOP)
+            Main.GenerateProjectFiles(selForms, selModules, txtPath.Text, projectName)
 
 
             Me.Cursor = Cursors.Default

@@ -579,8 +579,6 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
             Dim strStore As System.Array
             Dim ubound As Integer
             Dim elementCtr As Integer
-            Dim arrElements As Integer
-            Dim scope As Integer
             Dim strVar As String
             Dim strType As String
 
@@ -907,10 +905,7 @@ MsgBoxStyle.Information, "Evolution File Copy Error")
             Dim intScope As Integer
             Dim intLineCount As Integer
             Dim lineidx As Integer
-            Dim ubound As Integer
             Dim FunctionName As String
-            Dim strStore As System.Array
-            Dim strVar As String
             Dim strType As String
             Dim myPropDec As System.CodeDom.CodeMemberMethod
             Dim parameter As String

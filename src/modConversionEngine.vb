@@ -107,7 +107,6 @@ Module modConversionEngine
         ' starts, that is when procname or frmName changes or lineno does not move forward.
         ' WhileFlag is not reset even then.
         Static WhileFlag As Boolean
-        Static UpdateFlag As Boolean
         ' ModeArray is indexed by position in TObjectList. False means the closing code for that
         ' entry's mode is still to be written, and True means it has been. It holds 101 entries,
         ' so the index must stay below 101.

@@ -1,4 +1,4 @@
-''' <summary>Job 11: the rules of the helpers shipped into converted projects that need no server.</summary>
+''' <summary>The rules of the helpers shipped into converted projects that need no server.</summary>
 Public Class CompatibilityTests
 
     <Fact>

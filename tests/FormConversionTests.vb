@@ -1,4 +1,4 @@
-''' <summary>Job 6a: forms converted behind the licence, as Translate_Forms joins them.</summary>
+''' <summary>Forms converted behind the licence, as Translate_Forms joins them.</summary>
 <Collection("Main window")>
 Public Class FormConversionTests
 

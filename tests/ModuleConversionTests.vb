@@ -1,4 +1,4 @@
-''' <summary>Job 6b: modules converted behind the licence, as Translate_Modules joins them.</summary>
+''' <summary>Modules converted behind the licence, as Translate_Modules joins them.</summary>
 <Collection("Main window")>
 Public Class ModuleConversionTests
 

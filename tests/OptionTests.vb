@@ -1,4 +1,4 @@
-''' <summary>Job 5: each option, ticked through its menu handler after the window loads.</summary>
+''' <summary>Each option, ticked through its menu handler after the window loads.</summary>
 <Collection("Main window")>
 Public Class OptionTests
     Implements IClassFixture(Of LicenceService)

@@ -1,4 +1,4 @@
-''' <summary>Job 6c: the project file, written after the conversion and the support files.</summary>
+''' <summary>The project file, written after the conversion and the support files.</summary>
 <Collection("Main window")>
 Public Class ProjectFileTests
 

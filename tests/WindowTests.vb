@@ -1,4 +1,4 @@
-''' <summary>Jobs 4 and 7: the list buttons and the evaluation state, through the windows' handlers.</summary>
+''' <summary>The list buttons and the evaluation state, through the windows' handlers.</summary>
 <Collection("Main window")>
 Public Class WindowTests
 

@@ -36,8 +36,7 @@ Module modCompatibility
     Public Function ExecuteNonQuery(ByVal Sql As String) As Boolean
         Try
 
-            Dim ConnString As String = ConnStr
-            Dim cn As SqlConnection = New SqlConnection(ConnString)
+            Dim cn As SqlConnection = New SqlConnection(ConnStr)
             Dim cmd As SqlCommand = New SqlCommand()
             With cmd
                 .Connection = cn
